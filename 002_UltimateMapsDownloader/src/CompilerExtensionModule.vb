@@ -28,6 +28,7 @@ Module CompilerExtensionModule
 #End Region
 
 #Region "String Extensions"
+    <Runtime.CompilerServices.Extension()>
     Public Function ReplaceAll(ByVal str As String, ByVal charsToReplace() As Char, ByVal replaceWith As String) As String
         Dim s As String = str
         For Each c As Char In charsToReplace
@@ -53,6 +54,7 @@ Module CompilerExtensionModule
         Return sb.ToString
     End Function
 
+    <Runtime.CompilerServices.Extension()>
     Public Function WordWrap(ByVal text As String, ByVal maxLineLength As Integer) As String
         Dim sb As New StringBuilder
         Dim current As Integer = 0

@@ -19,6 +19,32 @@ Partial Public Class FoursquareMarker
 	Private Shared m_Images As ImageList = Nothing
 	Private Shared lock_objectImages As New Object
 
+	''' <summary>
+	''' A marker at the venue, named after it, described by its address and showing the icon of
+	''' its first category.
+	''' </summary>
+	Public Sub New(v As AlreLor.Web.API.Schema.Foursquare.Venue)
+		MyBase.New(New GMap.NET.PointLatLng(v.location.lat, v.location.lng))
+		m_venue = v
+		m_MarkerName = v.name
+		m_MarkerGUID = Guid.NewGuid()
+		Me.Size = New Size(32, 32)
+		Dim cat As AlreLor.Web.API.Schema.Foursquare.Category = Nothing
+		If v.categories IsNot Nothing AndAlso v.categories.Count > 0 Then cat = v.categories(0)
+		AddCategoryIcon(cat)
+		If cat Is Nothing Then
+			m_CategoryID = "Uncategorized"
+		Else
+			m_CategoryID = cat.id
+			m_Category = cat.name
+		End If
+		Dim address As New List(Of String)
+		For Each part As String In New String() {v.location.address, v.location.city, v.location.country}
+			If Not String.IsNullOrEmpty(part) Then address.Add(part)
+		Next
+		Me.ToolTipText = String.Join(", ", address) & vbCrLf & m_Category
+	End Sub
+
 	Public Shared Sub AddCategoryIcon(vc As AlreLor.Web.API.Schema.Foursquare.Category)
 		' A Nothing category falls back to the "Uncategorized" key and the default icon.
 		Dim vcId As String = "Uncategorized"

@@ -30,6 +30,14 @@ Public Class UmdMarker
 	End Sub
 
 	''' <summary>
+	''' A marker at a GPX waypoint, which is kept for the export.
+	''' </summary>
+	Public Sub New(wpt As wptType)
+		Me.New(New PointLatLng(CDbl(wpt.lat), CDbl(wpt.lon)))
+		m_wptWaypoint = wpt
+	End Sub
+
+	''' <summary>
 	''' Inserts a space where a lowercase letter is followed by an uppercase letter or a digit.
 	''' "GasStation2" becomes "Gas Station 2", and "ATM" stays unchanged.
 	''' </summary>

@@ -286,7 +286,7 @@ Partial Public Class frmMap
         End If
     End Sub
 
-    Private Sub GMap1_OnTileLoadComplete()
+    Private Sub GMap1_OnTileLoadComplete() Handles GMap1.OnTileLoadComplete
 
         ' Only the first completion after a start stops the animation.
         If m_NumberOfTilesDownloading Then 'otherwise it will be called many times!

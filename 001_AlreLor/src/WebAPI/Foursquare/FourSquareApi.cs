@@ -26,6 +26,10 @@ namespace AlreLor.WebAPI.Foursquare
         /// Sent as "v" on the three searches only; the token-signed calls never send it.
         /// </summary>
         private string m_VersionDate = "20140701";
+        /// <summary>
+        /// The setting FoursquareApiUrl, read once; the public service when it is absent.
+        /// </summary>
+        private static readonly string m_Authority = System.Configuration.ConfigurationManager.AppSettings["FoursquareApiUrl"] ?? "https://api.foursquare.com/v2/";
         #endregion
         #region Internal
         /// <summary>
@@ -67,7 +71,7 @@ namespace AlreLor.WebAPI.Foursquare
         {
             RestClient client = new RestClient
             {
-                Authority = "https://api.foursquare.com/v2/"
+                Authority = m_Authority
             };
 
             RestRequest request = new RestRequest
@@ -104,7 +108,7 @@ namespace AlreLor.WebAPI.Foursquare
         {
             RestClient client = new RestClient
             {
-                Authority = "https://api.foursquare.com/v2/"
+                Authority = m_Authority
             };
 
             RestRequest request = new RestRequest
@@ -129,7 +133,7 @@ namespace AlreLor.WebAPI.Foursquare
         {
             RestClient client = new RestClient
             {
-                Authority = "https://api.foursquare.com/v2/"
+                Authority = m_Authority
             };
 
             RestRequest request = new RestRequest
@@ -154,7 +158,7 @@ namespace AlreLor.WebAPI.Foursquare
         {
             RestClient client = new RestClient
             {
-                Authority = "https://api.foursquare.com/v2/"
+                Authority = m_Authority
             };
 
             RestRequest request = new RestRequest
@@ -173,7 +177,7 @@ namespace AlreLor.WebAPI.Foursquare
         {
             RestClient client = new RestClient
             {
-                Authority = "https://api.foursquare.com/v2/"
+                Authority = m_Authority
             };
 
             RestRequest request = new RestRequest
@@ -192,7 +196,7 @@ namespace AlreLor.WebAPI.Foursquare
         {
             RestClient client = new RestClient
             {
-                Authority = "https://api.foursquare.com/v2/"
+                Authority = m_Authority
             };
 
             RestRequest request = new RestRequest
@@ -213,7 +217,7 @@ namespace AlreLor.WebAPI.Foursquare
         {
             RestClient client = new RestClient
             {
-                Authority = "https://api.foursquare.com/v2/"
+                Authority = m_Authority
             };
 
             RestRequest request = new RestRequest
@@ -236,7 +240,7 @@ namespace AlreLor.WebAPI.Foursquare
         {
             RestClient client = new RestClient
             {
-                Authority = "https://api.foursquare.com/v2/"
+                Authority = m_Authority
             };
 
             RestRequest request = new RestRequest
@@ -263,7 +267,7 @@ namespace AlreLor.WebAPI.Foursquare
         {
             RestClient client = new RestClient
             {
-                Authority = "https://api.foursquare.com/v2/"
+                Authority = m_Authority
             };
 
             // The tip id is appended as a path segment, and only the token goes with it.
