@@ -15,7 +15,7 @@ if ! curl -s -o /dev/null "http://127.0.0.1:8720/reverse?lat=0&lng=0"; then
   started=$!
   for _ in $(seq 50); do curl -s -o /dev/null "http://127.0.0.1:8720/reverse?lat=0&lng=0" && break; sleep 0.1; done
 fi
-MONO_IOMAP=all mono "$exe" "$@"
+MONO_IOMAP=all MONO_ENV_OPTIONS="-O=-deadce" mono "$exe" "$@"
 rc=$?
 [ -n "$started" ] && kill "$started" 2>/dev/null
 exit $rc

@@ -28,6 +28,7 @@ Partial Public Class FoursquareMarker
 		m_venue = v
 		m_MarkerName = v.name
 		m_MarkerGUID = Guid.NewGuid()
+		Me.ToolTipMode = GMap.NET.WindowsForms.MarkerTooltipMode.Never
 		Me.Size = New Size(32, 32)
 		Dim cat As AlreLor.Web.API.Schema.Foursquare.Category = Nothing
 		If v.categories IsNot Nothing AndAlso v.categories.Count > 0 Then cat = v.categories(0)

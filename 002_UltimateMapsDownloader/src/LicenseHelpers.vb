@@ -16,17 +16,17 @@ Public Class LicenseHelpers
         ''First Run
         If MyAppSettings.GetAppConfig("DFR", True).Length = 0 Then
             m_IsFirstRun = True
-            MyAppSettings.SetAppConfig("DFR", DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss"), True)
+            MyAppSettings.SetAppConfig("DFR", DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"), True)
         End If
 
         If MyAppSettings.GetAppConfig("DFR_" & MyAppContext.ApplicationVersionMajor, True).Length = 0 Then
             m_IsFirstRunMajorVersion = True
-            MyAppSettings.SetAppConfig("DFR_" & MyAppContext.ApplicationVersionMajor, DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss"), True)
+            MyAppSettings.SetAppConfig("DFR_" & MyAppContext.ApplicationVersionMajor, DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"), True)
         End If
 
         If MyAppSettings.GetAppConfig("DFR_" & MyAppContext.ApplicationVersionShort, True).Length = 0 Then
             m_IsFirstRunLastVersion = True
-            MyAppSettings.SetAppConfig("DFR_" & MyAppContext.ApplicationVersionShort, DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss"), True)
+            MyAppSettings.SetAppConfig("DFR_" & MyAppContext.ApplicationVersionShort, DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"), True)
         End If
     End Sub
 

@@ -446,6 +446,14 @@ Public Class frmDownloadMap
         Return pointslist(x * TileMatrixSize.Height + y)
     End Function
 
+    ''' <summary>
+    ''' One tile of the map type, from the server, the cache or both as GMaps' access mode says. ex
+    ''' holds the error when there is no image.
+    ''' </summary>
+    Private Function GetTileImage(pos As GPoint, zoom As Integer, mapType As GMapProvider, ByRef ex As Exception) As Image
+        Return GMaps.Instance.GetImageFrom(mapType, pos, zoom, ex)
+    End Function
+
     Private Sub DownloadMap(pointslist As List(Of GPoint), Zoom As Integer, MapType As GMapProvider)
         Dim TileMatrixSize As Size = GetTileMatrixSize(pointslist)
         Dim LargeBitmap As Bitmap = Nothing, LargerTileBitmap As Bitmap = Nothing 'create empty image:
