@@ -719,12 +719,12 @@ namespace DevExpress.XtraBars.Ribbon
             if (Math.Abs(Width - builtWidth) > 40) QueueRebuild();
         }
 
-        void OnSkin(object sender, EventArgs e) { Paint(this, Skins.SkinManager.CurrentTint); }
+        void OnSkin(object sender, EventArgs e) { Tint(this, Skins.SkinManager.CurrentTint); }
 
-        static void Paint(Control c, Color tint)
+        static void Tint(Control c, Color tint)
         {
             c.BackColor = tint;
-            foreach (Control child in c.Controls) if (child is ToolStrip || child is Panel) Paint(child, tint);
+            foreach (Control child in c.Controls) if (child is ToolStrip || child is Panel) Tint(child, tint);
         }
 
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Rebuild(); }
