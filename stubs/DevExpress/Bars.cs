@@ -73,7 +73,6 @@ namespace DevExpress.XtraBars
             links.Add(l); Changed?.Invoke();
             return l;
         }
-        public int Count => links.Count;
         public IEnumerator<BarItemLink> GetEnumerator() => links.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => links.GetEnumerator();
     }
@@ -253,7 +252,9 @@ namespace DevExpress.XtraBars
                 split.ButtonClick += (s, e) => OnClick(link);
                 return split;
             }
-            return Menus.DropDownItem(place, DropDownControl.CreateDropDown());
+            var d = Menus.DropDownItem(place, DropDownControl.CreateDropDown());
+            if (!ActAsDropDown) d.Click += (s, e) => OnClick(link);
+            return d;
         }
 
         internal override void OnClick(BarItemLink link)
@@ -291,11 +292,10 @@ namespace DevExpress.XtraBars
             v.DisplayStyle = v.Image == null ? ToolStripItemDisplayStyle.Text : ToolStripItemDisplayStyle.ImageAndText;
             v.ImageAlign = ContentAlignment.MiddleLeft;
             v.TextAlign = TextAlignment == StringAlignment.Near ? ContentAlignment.MiddleLeft : TextAlignment == StringAlignment.Far ? ContentAlignment.MiddleRight : ContentAlignment.MiddleCenter;
-            if (v is ToolStripStatusLabel s)
-            {
-                s.Spring = AutoSize == BarStaticItemSize.Spring;
-                if (!s.Spring && Width > 0) { s.AutoSize = false; s.Width = Width; }
-            }
+            if (!(v is ToolStripStatusLabel s)) return;
+            s.Spring = AutoSize == BarStaticItemSize.Spring;
+            s.AutoSize = true; // Width is kept as the least width; longer text widens the label
+            if (!s.Spring && Width > s.GetPreferredSize(Size.Empty).Width) { s.AutoSize = false; s.Width = Width; }
         }
     }
 
@@ -473,7 +473,6 @@ namespace DevExpress.XtraBars
     public class PopupMenu : PopupControl
     {
         ToolStripDropDown menu;
-        public PopupMenu() { }
         public PopupMenu(IContainer container) { container.Add(this); }
         public BarItemLinkCollection ItemLinks { get; } = new BarItemLinkCollection(true);
         internal override ToolStripDropDown CreateDropDown() => Menus.Menu(() => ItemLinks);
@@ -553,7 +552,6 @@ namespace DevExpress.XtraBars.Ribbon
 
     public class ApplicationMenu : PopupMenu
     {
-        public ApplicationMenu() { }
         public ApplicationMenu(IContainer container) : base(container) { }
     }
 
@@ -679,7 +677,7 @@ namespace DevExpress.XtraBars.Ribbon
         {
             queued = false;
             if (IsDisposed) return;
-            foreach (var old in header.Items.Cast<ToolStripItem>().Where(i => i != appButton).ToList()) old.Dispose();
+            foreach (var old in header.Items.Cast<ToolStripItem>().Where(i => i != appButton).ToList()) { header.Items.Remove(old); old.Dispose(); }
             header.BackColor = body.BackColor = BackColor;
             var app = ApplicationButtonDropDownControl;
             if (appButton == null && app != null && ShowApplicationButton != DefaultBoolean.False)
@@ -719,11 +717,11 @@ namespace DevExpress.XtraBars.Ribbon
             if (Math.Abs(Width - builtWidth) > 40) QueueRebuild();
         }
 
-        void OnSkin(object sender, EventArgs e) { Tint(this, Skins.SkinManager.CurrentTint); }
+        void OnSkin(object sender, EventArgs e) { Tint(this, Skins.SkinManager.CurrentTint); Invalidate(true); }
 
         static void Tint(Control c, Color tint)
         {
-            c.BackColor = tint;
+            if (c is ToolStrip ts) ts.BackColor = tint; else c.BackColor = tint; // Mono's ToolStrip hides BackColor
             foreach (Control child in c.Controls) if (child is ToolStrip || child is Panel) Tint(child, tint);
         }
 
@@ -741,7 +739,7 @@ namespace DevExpress.XtraBars.Ribbon
         /// <summary>Item shortcuts; keys without modifiers are left to text boxes that have the focus.</summary>
         void OnFormKeyDown(object sender, KeyEventArgs e)
         {
-            var item = Items.FirstOrDefault(i => i.ItemShortcut != null && i.ItemShortcut.Key == e.KeyData && i.Enabled && i.Visibility != BarItemVisibility.Never);
+            var item = Items.Concat(merged?.Items ?? Enumerable.Empty<BarItem>()).FirstOrDefault(i => i.ItemShortcut != null && i.ItemShortcut.Key == e.KeyData && i.Enabled && i.Visibility != BarItemVisibility.Never);
             if (item == null) return;
             Control focus = keyForm;
             while (focus is ContainerControl cc && cc.ActiveControl != null) focus = cc.ActiveControl;

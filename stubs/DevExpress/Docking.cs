@@ -130,7 +130,6 @@ namespace DevExpress.XtraBars.Docking2010
     public class DocumentManager : Component, ISupportInitialize
     {
         BaseView view;
-        public DocumentManager() { }
         public DocumentManager(IContainer container) { container.Add(this); }
         public Form MdiParent { get; set; }
         public object MenuManager { get; set; }
@@ -177,7 +176,7 @@ namespace DevExpress.XtraBars.Docking2010.Views
     {
         internal readonly ToolStripButton Tab = new ToolStripButton();
         internal BaseDocument(Form form) { Form = form; Tab.Tag = this; Tab.Text = form.Text; }
-        public Form Form { get; }
+        internal Form Form { get; }
         public string Caption { get => Tab.Text; set => Tab.Text = value; }
         public Image Image { get => Tab.Image; set => Tab.Image = value; }
     }
@@ -187,7 +186,6 @@ namespace DevExpress.XtraBars.Docking2010.Views.Tabbed
 {
     public class TabbedView : BaseView
     {
-        public TabbedView() { }
         public TabbedView(IContainer container) { container.Add(this); }
 
         /// <summary>Makes the form a maximized MDI child of the manager's MdiParent with a tab for it.</summary>

@@ -274,7 +274,7 @@ namespace DevExpress.XtraEditors
 
     public class SimpleButton : Button
     {
-        readonly ToolTip tip = new ToolTip();
+        ToolTip tip;
         ImageLocation imageLocation;
         public SimpleButton() { TextImageRelation = TextImageRelation.ImageBeforeText; }
 
@@ -290,8 +290,8 @@ namespace DevExpress.XtraEditors
             }
         }
 
-        public string ToolTip { get => tip.GetToolTip(this); set => tip.SetToolTip(this, value); }
-        protected override void Dispose(bool disposing) { if (disposing) tip.Dispose(); base.Dispose(disposing); }
+        public string ToolTip { get => tip?.GetToolTip(this) ?? ""; set => (tip ?? (tip = new ToolTip())).SetToolTip(this, value); }
+        protected override void Dispose(bool disposing) { if (disposing) tip?.Dispose(); base.Dispose(disposing); }
     }
 
     public class GroupControl : GroupBox, ISupportInitialize
@@ -326,16 +326,15 @@ namespace DevExpress.XtraEditors.Controls
 
     public class EditorButton
     {
-        public EditorButton() { }
         public EditorButton(ButtonPredefines kind) { Kind = kind; }
-        public ButtonPredefines Kind { get; set; }
+        public ButtonPredefines Kind { get; }
     }
 
     public class LookUpColumnInfo
     {
         public LookUpColumnInfo(string fieldName, string caption) { FieldName = fieldName; Caption = caption; }
-        public string FieldName { get; set; }
-        public string Caption { get; set; }
+        public string FieldName { get; }
+        public string Caption { get; }
     }
 
     /// <summary>A list with AddRange, the collection type of the suite's designers.</summary>
@@ -394,7 +393,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemComboBox : RepositoryItemButtonEdit
     {
-        public RepositoryItemComboBox() : this(null) { }
         internal RepositoryItemComboBox(ComboBox.ObjectCollection target) { Items = new ComboBoxItemCollection(target); }
         public ComboBoxItemCollection Items { get; }
         public bool AutoComplete { get; set; } = true;
@@ -461,7 +459,6 @@ namespace DevExpress.XtraEditors.DXErrorProvider
     {
         readonly HashSet<Control> errors = new HashSet<Control>();
         readonly Dictionary<Control, ErrorType> types = new Dictionary<Control, ErrorType>();
-        public DXErrorProvider() { }
         public DXErrorProvider(IContainer container) : base(container) { }
 
         public new void SetError(Control control, string text)
@@ -469,7 +466,6 @@ namespace DevExpress.XtraEditors.DXErrorProvider
             if (string.IsNullOrEmpty(text)) errors.Remove(control); else errors.Add(control);
             base.SetError(control, text);
         }
-        public void SetError(Control control, string text, ErrorType errorType) { SetErrorType(control, errorType); SetError(control, text); }
         public void SetErrorType(Control control, ErrorType errorType) { types[control] = errorType; }
 
         public void ClearErrors()

@@ -67,7 +67,6 @@ namespace DevExpress.Utils
     public class ToolTipController : Component
     {
         HintWindow window;
-        public ToolTipController() { }
         public ToolTipController(IContainer container) { container.Add(this); }
         public bool Rounded { get; set; }
         public bool ShowBeak { get; set; }
@@ -332,7 +331,7 @@ namespace DevExpress.XtraWaitForm
             ClientSize = new Size(260, 86);
             BackColor = Color.White;
             caption.Font = new Font(Font.FontFamily, 10f, FontStyle.Bold);
-            var bar = new ProgressBar { Style = ProgressBarStyle.Marquee, Bounds = new Rectangle(16, 58, 228, 14) };
+            var bar = new ProgressBar { Style = ProgressBarStyle.Marquee, Bounds = new Rectangle(16, 58, 228, 14), Anchor = AnchorStyles.Left | AnchorStyles.Right | AnchorStyles.Top };
             Controls.AddRange(new Control[] { caption, description, bar });
         }
 
@@ -342,6 +341,7 @@ namespace DevExpress.XtraWaitForm
         {
             if (captionText != null) caption.Text = captionText;
             if (descriptionText != null) description.Text = descriptionText;
+            Width = Math.Max(260, Math.Max(caption.Right, description.Right) + 16);
             Refresh();
         }
     }

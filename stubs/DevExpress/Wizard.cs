@@ -18,15 +18,6 @@ namespace DevExpress.XtraWizard
         internal WizardPageChangingEventArgs(BaseWizardPage prev, BaseWizardPage page, Direction direction)
         { PrevPage = prev; Page = page; Direction = direction; }
         public BaseWizardPage PrevPage { get; }
-        public BaseWizardPage Page { get; set; }
-        public Direction Direction { get; }
-    }
-
-    public class WizardPageChangedEventArgs : EventArgs
-    {
-        internal WizardPageChangedEventArgs(BaseWizardPage prev, BaseWizardPage page, Direction direction)
-        { PrevPage = prev; Page = page; Direction = direction; }
-        public BaseWizardPage PrevPage { get; }
         public BaseWizardPage Page { get; }
         public Direction Direction { get; }
     }
@@ -59,12 +50,11 @@ namespace DevExpress.XtraWizard
 
     public class WelcomeWizardPage : BaseWizardPage
     {
-        string introductionText = "", proceedText = "To continue, click Next.";
+        string introductionText = "";
         public WelcomeWizardPage() { base.Text = "Welcome to the Wizard"; }
         internal override bool Exterior => true;
         public string IntroductionText { get => introductionText; set { introductionText = value ?? ""; Invalidate(); } }
-        public string ProceedText { get => proceedText; set { proceedText = value ?? ""; Invalidate(); } }
-        protected override void OnPaint(PaintEventArgs e) { DrawBlock(e.Graphics, ProceedText, DrawBlock(e.Graphics, IntroductionText, 0)); }
+        protected override void OnPaint(PaintEventArgs e) { DrawBlock(e.Graphics, "To continue, click Next.", DrawBlock(e.Graphics, IntroductionText, 0)); }
     }
 
     public class CompletionWizardPage : BaseWizardPage
@@ -95,7 +85,6 @@ namespace DevExpress.XtraWizard
 
         public DevExpress.XtraEditors.Controls.ItemList<BaseWizardPage> Pages { get; } = new DevExpress.XtraEditors.Controls.ItemList<BaseWizardPage>();
         public event EventHandler<WizardPageChangingEventArgs> SelectedPageChanging;
-        public event EventHandler<WizardPageChangedEventArgs> SelectedPageChanged;
 
         bool IsLast => selected is CompletionWizardPage || Pages.IndexOf(selected) == Pages.Count - 1;
 
@@ -110,9 +99,7 @@ namespace DevExpress.XtraWizard
                 var dir = Pages.IndexOf(value) < Pages.IndexOf(prev) ? Direction.Backward : Direction.Forward;
                 var e = new WizardPageChangingEventArgs(prev, value, dir);
                 SelectedPageChanging?.Invoke(this, e);
-                if (e.Cancel || e.Page == null || SelectedPage != prev) return;
-                Show(e.Page);
-                SelectedPageChanged?.Invoke(this, new WizardPageChangedEventArgs(prev, e.Page, dir));
+                if (!e.Cancel && SelectedPage == prev) Show(value);
             }
         }
 
@@ -155,7 +142,9 @@ namespace DevExpress.XtraWizard
         void LayoutPage()
         {
             int y = Height - ButtonBar + 12;
-            cancel.Location = new Point(Width - 92, y); next.Location = new Point(Width - 182, y); back.Location = new Point(Width - 266, y);
+            cancel.Location = new Point(Width - cancel.Width - 12, y);
+            next.Location = new Point(cancel.Left - next.Width - 10, y);
+            back.Location = new Point(next.Left - back.Width - 2, y);
             var p = SelectedPage;
             if (p == null) return;
             p.Bounds = p.Exterior ? new Rectangle(Banner + 16, 72, Width - Banner - 32, Height - ButtonBar - 80)
