@@ -12,6 +12,7 @@ Public Class MapFunctionMeasure
     Private m_Points As New List(Of PointLatLng)
     Private m_MousePoint As PointLatLng = PointLatLng.Empty
     Private m_Finished As Boolean = False
+    Private m_FinishedAt As Point
     Private WithEvents m_Dialog As frmMeasureDialog = Nothing
 
     Public Sub New(map As GMapControl)
@@ -51,9 +52,15 @@ Public Class MapFunctionMeasure
     ''' finish ends the line instead of adding the point.
     ''' </summary>
     Public Sub OnMouseUp(location As Point, finish As Boolean)
+        ' The button-up of a double-click comes after the double-click ended the line: skip it once.
+        If m_Finished AndAlso Not finish AndAlso location = m_FinishedAt Then
+            m_FinishedAt = New Point(-1, -1)
+            Return
+        End If
         If m_Finished Then Clear()
         If finish Then
             m_Finished = m_Points.Count > 0
+            m_FinishedAt = location
             m_Dialog.Distance = 0
         Else
             m_Points.Add(m_Map.FromLocalToLatLng(location.X, location.Y))

@@ -79,7 +79,7 @@ Public Class UmdMarker
 				m_Images48.ColorDepth = ColorDepth.Depth32Bit
 
 				' Reading the pictures that don't have the category name in thair name.
-				Dim dr As String = Application.StartupPath + "\Markers\"
+				Dim dr As String = Path.Combine(Application.StartupPath, "Markers")
 				' If the Markers folder is missing, this throws. The lists stay empty and the
 				' Catch below absorbs the error.
 				Dim files() As String = Directory.GetFiles(dr, "*.png")
@@ -89,7 +89,7 @@ Public Class UmdMarker
 				If files.Count > 0 Then
 					For Each fl As String In files
 						Dim bmp2 = New Bitmap(fl)
-						Dim m_imgKey As String = fl.Substring(fl.LastIndexOf("\") + 1)
+						Dim m_imgKey As String = Path.GetFileName(fl)
 						m_imgKey = m_imgKey.Substring(0, m_imgKey.LastIndexOf(".")).Trim
 						m_Images.Images.Add(FormatName(m_imgKey), bmp2)
 						m_Images48.Images.Add(FormatName(m_imgKey), bmp2)
@@ -104,12 +104,12 @@ Public Class UmdMarker
 					If files.Count > 0 Then
 						For Each fl As String In files
 							Dim bmp2 = New Bitmap(fl)
-							Dim startWord As String = dir.Substring(dir.LastIndexOf("\") + 1)
+							Dim startWord As String = Path.GetFileName(dir)
 							' Make background around icon transparent
 							If (bmp2.GetPixel(0, 0).R = 255) And (bmp2.GetPixel(0, 0).G = 255) And (bmp2.GetPixel(0, 0).B = 255) Then
 								bmp2.MakeTransparent(Color.White)
 							End If
-							Dim m_imgKey As String = fl.Substring(fl.LastIndexOf("\") + 1)
+							Dim m_imgKey As String = Path.GetFileName(fl)
 							m_imgKey = m_imgKey.Substring(0, m_imgKey.LastIndexOf(".")).Trim
 							' The file "9. Flags 4\Start.png" gets the key "9. Flags 4#Start",
 							' which is the form IconImage expects.

@@ -107,7 +107,7 @@ Public Class UmdProject
 
         ' current location
         m_CurrentMarker = New GMapMarkerImage(GMap1.Position, My.Resources.Arrow16)
-        m_overlayRoutes.Markers.Add(m_CurrentMarker)
+        m_overlayMarkers.Markers.Add(m_CurrentMarker)
 
         ' set current marker and zoom
         GMap1.Position = m_CurrentMarker.Position

@@ -8,7 +8,7 @@ Imports System.Text
 
 Public Class frmDownloadMap
     Private Const c_Language As String = "en"
-    Private c_maxServers As Integer = 27
+    Private c_maxServers As Integer = 28
     Private m_ImageFormat1 As System.Drawing.Imaging.ImageFormat = System.Drawing.Imaging.ImageFormat.Jpeg
     Private m_TotalTiles As Integer = 0
     Private m_TotalDownloadErrors As Integer = 0
@@ -603,12 +603,9 @@ Public Class frmDownloadMap
                                     'Large tile
                                     If (k = 0 And l = 0) Then
                                         ' Block corners come from the block's first tile and from
-                                        ' tile (size-1, size-1) of the block.
+                                        ' the far corner of the whole block, also for partial blocks.
                                         LargerTileTopLeft = topleft
-                                    End If
-
-                                    If (k = LargerTilesMatrixSize - 1 And l = LargerTilesMatrixSize - 1) Then
-                                        LargerTileBottomRight = bottomright
+                                        LargerTileBottomRight = MapType.Projection.FromPixelToLatLng(New GPoint(Pt3.X + LargerTilesMatrixSize * MapType.Projection.TileSize.Width, Pt3.Y + LargerTilesMatrixSize * MapType.Projection.TileSize.Height), Zoom)
                                     End If
                                 End If
                             Catch
@@ -625,7 +622,7 @@ Public Class frmDownloadMap
                             lp = f.Substring(0, f.LastIndexOf("\"))
                             fn = f.Substring(f.LastIndexOf("\") + 1)
 
-                            If Not Directory.Exists(lp) Then
+                            If Not JustCacheTiles And Not Directory.Exists(lp) Then
                                 Helpers.CreateSubFolders(lp)
                             End If
 
@@ -696,7 +693,7 @@ Public Class frmDownloadMap
                                             File.Delete(f)
                                         End If
 
-                                        bmp.Save(f, Me.SaveImageFormat)
+                                        bmp.Save(Path.GetFullPath(f), Me.SaveImageFormat)
 
                                         ' Create world file if neccesary.
                                         ' How to calculate ESRI world file: http://gis.stackexchange.com/questions/26064/how-to-find-coordinates-of-a-geotiff-image/26065#26065
@@ -803,7 +800,7 @@ Public Class frmDownloadMap
                             File.Delete(largerTilepath)
                         End If
 
-                        LargerTileBitmap.Save(largerTilepath, Me.SaveImageFormat)
+                        LargerTileBitmap.Save(Path.GetFullPath(largerTilepath), Me.SaveImageFormat)
 
                         'Create world file if neccesary.
                         'How to calculate ESRI world file: http://gis.stackexchange.com/questions/26064/how-to-find-coordinates-of-a-geotiff-image/26065#26065
@@ -941,7 +938,7 @@ Public Class frmDownloadMap
                 File.Delete(LargeImagePath)
             End If
 
-            LargeBitmap.Save(LargeImagePath, Me.SaveImageFormat)
+            LargeBitmap.Save(Path.GetFullPath(LargeImagePath), Me.SaveImageFormat)
 
             'Create world file if neccesary.
             'How to calculate ESRI world file: http://gis.stackexchange.com/questions/26064/how-to-find-coordinates-of-a-geotiff-image/26065#26065

@@ -89,15 +89,11 @@ Partial Public Class frmMap
                 Case "Clear Route" : Me.UmdProject.ClearRoute()
                 Case "Set route start" : Me.UmdProject.SetRouteStart(Me.UmdProject.CurrentMarker.Position)
                 Case "Add Point to Route"
-                    ' When the command comes from a context menu, it uses the right-clicked
-                    ' marker, and nothing is added if no marker was right-clicked. When it comes
-                    ' from the ribbon, it uses the current marker.
-                    If e.Link.IsLinkInMenu Then
-                        ' It means something was right clicked
-                        ' So add marker to route
-                        If m_markerRightClick IsNot Nothing Then
-                            Me.UmdProject.AddPointToRoute(m_markerRightClick.Position)
-                        End If
+                    ' From the marker menu it uses the right-clicked marker. From the ribbon or the
+                    ' location menu (which moved the current marker to the clicked point) it uses
+                    ' the current marker.
+                    If e.Link.IsLinkInMenu AndAlso m_markerRightClick IsNot Nothing Then
+                        Me.UmdProject.AddPointToRoute(m_markerRightClick.Position)
                     Else
                         Me.UmdProject.AddPointToRoute(Me.UmdProject.CurrentMarker.Position)
                     End If

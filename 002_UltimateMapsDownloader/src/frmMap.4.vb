@@ -25,6 +25,9 @@ Partial Public Class frmMap
     Protected Overrides Sub OnShown(ByVal e As System.EventArgs)
         MyBase.OnShown(e)
 
+        ' Mono raises Shown while the main window is still being shown, before its message loop
+        ' runs (a Cancel below would dispose it there); the checks are posted to that loop.
+        BeginInvoke(New MethodInvoker(Sub()
         Try
             ' The activation check is skipped while a debugger is attached. If activation is
             ' cancelled or fails, the form closes and the application exits.
@@ -52,6 +55,7 @@ Partial Public Class frmMap
         Catch ex As Exception
             MyAppContext.HandleDebugException(ex)
         End Try
+        End Sub))
 
     End Sub
 
@@ -530,10 +534,11 @@ Partial Public Class frmMap
         UmdProject.LoadProject(fname)
 
         ShowSelectedDownloadArea()
+        SetMapStatus()
 
-        ' Uses the text after the last backslash, or the whole name if there is none. A later
-        ' SetMapStatus call replaces this title with the map type caption.
-        Me.Text = fname.Substring(fname.LastIndexOf("\") + 1)
+        ' The file's name without its folder. A later SetMapStatus call replaces this title with
+        ' the map type caption.
+        Me.Text = IO.Path.GetFileName(fname)
     End Sub
 #End Region
 
@@ -541,7 +546,7 @@ Partial Public Class frmMap
     Private Sub FindLocation()
         Dim idx As Integer
 
-        Dim szKeyWord As String = txtKeyWord.EditValue.ToString.Trim
+        Dim szKeyWord As String = Convert.ToString(txtKeyWord.EditValue).Trim
         If szKeyWord = "" Then
             ShowWarning("Please enter keywords", "Warning - Ultimate Maps Downloader")
             Return
@@ -556,7 +561,7 @@ Partial Public Class frmMap
 
         UmdProject.CurrentMarker.Position = GMap1.Position
         UmdProject.CurrentMarker.ToolTipText = ""
-        ShowMarkerInfo(UmdProject.CurrentMarker)
+        ShowMarkerInfo(UmdProject.CurrentMarker, True)
 
         SetMapStatus()
 
@@ -610,7 +615,7 @@ Partial Public Class frmMap
                 Using (tmp)
                     If sdialLog.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-                        tmp.Save(sdialLog.FileName)
+                        tmp.Save(sdialLog.FileName, If(sdialLog.FileName.ToLower.EndsWith(".jpg"), Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
 
                         MyAppContext.StatusBarText = "Saving: " & sdialLog.FileName
 

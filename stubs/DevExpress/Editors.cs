@@ -225,7 +225,7 @@ namespace DevExpress.XtraEditors
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public event EventHandler<HyperlinkClickEventArgs> HyperlinkClick;
 
-        public new string Text { get => raw; set { raw = value ?? ""; Render(); } }
+        public new string Text { get => raw; set { if (InvokeRequired) { Invoke(new Action(() => Text = value)); return; } raw = value ?? ""; Render(); } }
         public bool AllowHtmlString { get => allowHtml; set { allowHtml = value; Render(); } }
 
         public LabelAutoSizeMode AutoSizeMode

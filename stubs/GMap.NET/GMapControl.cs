@@ -577,6 +577,11 @@ namespace GMap.NET.WindowsForms
             base.OnMouseClick(e);
         }
 
+        /// <summary>Alt alone is the selection key: it must not start the form's menu keyboard mode (on Mono
+        /// that mode takes the mouse until the next click, so Alt+drag would never reach the map).</summary>
+        protected override bool ProcessCmdKey(ref Message msg, Keys keyData) =>
+            (keyData == (Keys.Menu | Keys.Alt) && !DisableAltForSelection) || base.ProcessCmdKey(ref msg, keyData);
+
         protected override void OnMouseLeave(EventArgs e)
         {
             UpdateHover(new Point(-10000, -10000));
