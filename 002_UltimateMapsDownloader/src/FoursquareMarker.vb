@@ -72,7 +72,7 @@ Partial Public Class FoursquareMarker
 				Dim m_imgKey As String = fl.Substring(fl.LastIndexOf("\") + 1)
 				' The key is the file name without ".png", which is the category id.
 				If m_Images.Images.Keys.IndexOf(m_imgKey.Substring(0, m_imgKey.LastIndexOf(".")).Trim) < 0 Then
-					Dim bmp2 = New Bitmap(fl)
+					Dim bmp2 = New Bitmap(Path.GetFullPath(fl))
 					m_Images.Images.Add(m_imgKey.Substring(0, m_imgKey.LastIndexOf(".")).Trim, bmp2)
 				End If
 			End If
@@ -106,9 +106,9 @@ Partial Public Class FoursquareMarker
 					If File.GetCreationTime(fl) < Date.Today.AddMonths(-1) Then
 						File.Delete(fl)
 					Else
-						Dim m_imgKey As String = fl.Substring(fl.LastIndexOf("\") + 1)
+						Dim m_imgKey As String = Path.GetFileName(fl)
 						If m_Images.Images.Keys.IndexOf(m_imgKey.Substring(0, m_imgKey.LastIndexOf(".")).Trim) < 0 Then
-							Dim bmp2 = New Bitmap(fl)
+							Dim bmp2 = New Bitmap(Path.GetFullPath(fl))
 							m_Images.Images.Add(m_imgKey.Substring(0, m_imgKey.LastIndexOf(".")).Trim, bmp2)
 						End If
 					End If

@@ -255,6 +255,9 @@ Private Function UninstallCheck() As Boolean
 
 		'Clear the maps cached information
 		MyAppForms.MainForm.ShowWaitForm("Cleaning data", "Working...")
+		' Only a map window points the tile cache at the program's folder, and this run opens none.
+		Using cacheOwner As New GMap.NET.WindowsForms.GMapControl With {.CacheLocation = MyAppSettings.CacheLocation}
+		End Using
 		' The cutoff lies far ahead, so every cached tile counts as older and is removed.
 		GMap.NET.GMaps.Instance.PrimaryCache.DeleteOlderThan(New Date(2030, 1, 1), Nothing)
 		GMap.NET.GMaps.Instance.OptimizeMapDb("")
