@@ -85,6 +85,11 @@ Public Class Issue7Tests
     ''' <summary>Runs the message loop until the map's tile loading is over (the animation stops).</summary>
     Private Shared Sub PumpUntilTilesLoaded()
         Dim watch As Stopwatch = Stopwatch.StartNew()
+        ' Loading starts on the tile threads: give it a moment to begin before waiting for its end.
+        While MyAppForms.MainForm.AnimationWorkingStoped AndAlso watch.ElapsedMilliseconds < 1000
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
         While Not MyAppForms.MainForm.AnimationWorkingStoped AndAlso watch.ElapsedMilliseconds < 20000
             Application.DoEvents()
             Thread.Sleep(20)
