@@ -235,6 +235,7 @@ namespace GMap.NET.WindowsForms
                 foreach (var b in tiles.Values) b.Dispose();
                 tiles.Clear();
                 failed.Clear();
+                pending.Clear(); // loads already under way used the access mode of their request: ask again
             }
             foreach (var t in VisibleTiles()) Request(t.Key);
             Invalidate();

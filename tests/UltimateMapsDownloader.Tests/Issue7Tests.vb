@@ -97,6 +97,16 @@ Public Class Issue7Tests
         Assert.True(MyAppForms.MainForm.AnimationWorkingStoped)
     End Sub
 
+    ''' <summary>Waits for the tiles themselves: the animation may also belong to a load of another map.</summary>
+    Private Sub PumpUntilCovered()
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        While Uncovered() >= 0.05 AndAlso watch.ElapsedMilliseconds < 20000
+            Application.DoEvents()
+            Thread.Sleep(50)
+        End While
+        Assert.True(Uncovered() < 0.05)
+    End Sub
+
     ''' <summary>The share of the map image that shows the control's background (no tile there).</summary>
     Private Function Uncovered() As Double
         Using img As Bitmap = CType(Map.ToImage(), Bitmap)
@@ -126,7 +136,7 @@ Public Class Issue7Tests
         Map.ReloadMap()
         Assert.False(MyAppForms.MainForm.AnimationWorkingStoped)
         PumpUntilTilesLoaded()
-        Assert.True(Uncovered() < 0.05)
+        PumpUntilCovered()
 
         Assert.Equal("OpenStreetMap", Status("lblMapServer"))
         Assert.Equal("Zoom 6", Status("lblZoomLevel"))
@@ -245,8 +255,7 @@ Public Class Issue7Tests
         Try
             Click("Reload")
             Assert.Equal(AccessMode.CacheOnly, GMaps.Instance.Mode)
-            PumpUntilTilesLoaded()
-            Assert.True(Uncovered() < 0.05)
+            PumpUntilCovered()
 
             Map.ReloadMap()
             PumpUntilTilesLoaded()
