@@ -20,18 +20,7 @@ Imports GMap.NET.WindowsForms
 <Collection("Program")>
 Public Class Issue10Tests
 
-    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
     Private Shared ReadOnly ChampDeMars As New PointLatLng(48.857, 2.296)
-
-    Private Shared Function [Get](o As Object, name As String) As Object
-        Dim p As PropertyInfo = o.GetType.GetProperty(name, Flags)
-        If p IsNot Nothing Then Return p.GetValue(o)
-        Return o.GetType.GetField(name, Flags).GetValue(o)
-    End Function
-
-    Private Shared Function Run(o As Object, name As String, ParamArray args() As Object) As Object
-        Return o.GetType.GetMethod(name, Flags).Invoke(o, args)
-    End Function
 
     Private Shared Function Text(o As Object, name As String) As String
         Return CType([Get](o, name), Control).Text
@@ -41,12 +30,6 @@ Public Class Issue10Tests
         Return CType([Get](o, name), ucToggleSwitch)
     End Function
 
-    ''' <summary>A map tab as the main window loads it (its Load handler), without showing it.</summary>
-    Private Shared Function LoadMap() As frmMap
-        Dim map As New frmMap With {.ClientSize = New Drawing.Size(1000, 700)}
-        Run(map, "frmMap_Load", map, EventArgs.Empty)
-        Return map
-    End Function
 
     Private Shared Sub ClickMapItem(map As frmMap, tag As String)
         Dim ribbon As RibbonControl = CType([Get](map, "RibbonControl1"), RibbonControl)

@@ -19,14 +19,12 @@ Imports GMap.NET.WindowsForms
 Public Class Issue7Tests
     Implements IDisposable
 
-    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
     Private Shared ReadOnly Eiffel As New PointLatLng(48.85837, 2.294481)
     Private Shared ReadOnly NotreDame As New PointLatLng(48.85297, 2.3499)
     Private ReadOnly m_Form As frmMap
 
     Public Sub New()
-        m_Form = New frmMap With {.ClientSize = New Size(1000, 700)}
-        Run(m_Form, "frmMap_Load", m_Form, EventArgs.Empty)
+        m_Form = LoadMap()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -45,16 +43,6 @@ Public Class Issue7Tests
         End Get
     End Property
 
-    Private Shared Function [Get](o As Object, name As String) As Object
-        Dim p As PropertyInfo = o.GetType.GetProperty(name, Flags)
-        If p IsNot Nothing Then Return p.GetValue(o)
-        Return o.GetType.GetField(name, Flags).GetValue(o)
-    End Function
-
-    Private Shared Function Run(o As Object, name As String, ParamArray args() As Object) As Object
-        Return o.GetType.GetMethod(name, Flags).Invoke(o, args)
-    End Function
-
     ''' <summary>A caption of the main window's status bar.</summary>
     Private Shared Function Status(name As String) As String
         Return CType([Get](MyAppForms.MainForm, name), BarItem).Caption
@@ -64,12 +52,8 @@ Public Class Issue7Tests
         Return CType([Get](m_Form, name), T)
     End Function
 
-    ''' <summary>ItemClick for the item with this tag (or caption), on the ribbon or in a popup menu.</summary>
     Private Sub Click(id As String, Optional menu As String = Nothing)
-        Dim ribbon As RibbonControl = Item(Of RibbonControl)("RibbonControl1")
-        Dim bar As BarItem = ribbon.Items.First(Function(i) id.Equals(If(i.Tag, i.Caption)))
-        Dim links As IEnumerable(Of BarItemLink) = If(menu Is Nothing, ribbon.Pages.SelectMany(Function(p) p.Groups).SelectMany(Function(g) g.ItemLinks), Item(Of PopupMenu)(menu).ItemLinks)
-        Run(m_Form, "RibbonControl1_ItemClick", ribbon, New ItemClickEventArgs(bar, links.First(Function(l) l.Item Is bar)))
+        FormDriver.Click(m_Form, id, menu)
     End Sub
 
     Private Function Local(p As PointLatLng) As Point

@@ -18,7 +18,6 @@ Imports GMap.NET.WindowsForms
 Public Class Issue8Tests
     Implements IDisposable
 
-    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
     ' Two small areas as AddPolygon gets them (first and second corner); at zoom 9 the first
     ' covers tiles 255..257 x 232..233, at zoom 8 tiles 127..128 x 116.
     Private Shared ReadOnly Area1 As PointLatLng() = {New PointLatLng(16.4255, -0.6372), New PointLatLng(15.6177, 0.7635)}
@@ -36,16 +35,6 @@ Public Class Issue8Tests
         m_Owner.Dispose()
         If Directory.Exists(m_Folder) Then Directory.Delete(m_Folder, True)
     End Sub
-
-    Private Shared Function [Get](o As Object, name As String) As Object
-        Dim p As PropertyInfo = o.GetType.GetProperty(name, Flags)
-        If p IsNot Nothing Then Return p.GetValue(o)
-        Return o.GetType.GetField(name, Flags).GetValue(o)
-    End Function
-
-    Private Shared Function Run(o As Object, name As String, ParamArray args() As Object) As Object
-        Return o.GetType.GetMethod(name, Flags).Invoke(o, args)
-    End Function
 
     Private Shared Function Ctl(Of T As Control)(dlg As Form, name As String) As T
         Return CType(dlg.Controls.Find(name, True)(0), T)

@@ -17,15 +17,13 @@ Imports GMap.NET.WindowsForms
 Public Class Issue9Tests
     Implements IDisposable
 
-    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
     Private Shared ReadOnly Eiffel As New PointLatLng(48.85837, 2.294481)
     Private Shared ReadOnly Louvre As New PointLatLng(48.86061, 2.33764)
     Private Shared ReadOnly NotreDame As New PointLatLng(48.85297, 2.3499)
     Private ReadOnly m_Form As frmMap
 
     Public Sub New()
-        m_Form = New frmMap With {.ClientSize = New Size(1000, 700)}
-        Run(m_Form, "frmMap_Load", m_Form, EventArgs.Empty)
+        m_Form = LoadMap()
         Map.Zoom = 14
         Map.Position = Eiffel
     End Sub
@@ -47,27 +45,8 @@ Public Class Issue9Tests
         End Get
     End Property
 
-    Private Shared Function [Get](o As Object, name As String) As Object
-        Dim p As PropertyInfo = o.GetType.GetProperty(name, Flags)
-        If p IsNot Nothing Then Return p.GetValue(o)
-        Return o.GetType.GetField(name, Flags).GetValue(o)
-    End Function
-
-    Private Shared Function Run(o As Object, name As String, ParamArray args() As Object) As Object
-        Return o.GetType.GetMethod(name, Flags).Invoke(o, args)
-    End Function
-
-    ''' <summary>The ribbon's ItemClick for the item with this tag, clicked on the ribbon or in a popup menu.</summary>
     Private Sub Click(tag As String, Optional menu As String = Nothing)
-        Dim ribbon As RibbonControl = CType([Get](m_Form, "RibbonControl1"), RibbonControl)
-        Dim item As BarItem = ribbon.Items.First(Function(i) tag.Equals(i.Tag))
-        Dim links As IEnumerable(Of BarItemLink)
-        If menu Is Nothing Then
-            links = ribbon.Pages.SelectMany(Function(p) p.Groups).SelectMany(Function(g) g.ItemLinks)
-        Else
-            links = CType([Get](m_Form, menu), PopupMenu).ItemLinks
-        End If
-        Run(m_Form, "RibbonControl1_ItemClick", ribbon, New ItemClickEventArgs(item, links.First(Function(l) l.Item Is item)))
+        FormDriver.Click(m_Form, tag, menu)
     End Sub
 
     Private Sub Mouse(handler As String, button As MouseButtons, p As Point, Optional clicks As Integer = 1)
