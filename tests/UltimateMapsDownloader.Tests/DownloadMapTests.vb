@@ -15,7 +15,7 @@ Imports GMap.NET.WindowsForms
 ''' recorded, so a fault fails the test instead of waiting on it.
 ''' </summary>
 <Collection("Program")>
-Public Class Issue8Tests
+Public Class DownloadMapTests
     Implements IDisposable
 
     ' Two small areas as AddPolygon gets them (first and second corner); at zoom 9 the first

@@ -16,7 +16,7 @@ Imports GMap.NET.WindowsForms
 ''' pass. The map services stand-in serves tiles, geocoding and routes.
 ''' </summary>
 <Collection("Program")>
-Public Class Issue7Tests
+Public Class MapWindowTests
     Implements IDisposable
 
     Private Shared ReadOnly Eiffel As New PointLatLng(48.85837, 2.294481)

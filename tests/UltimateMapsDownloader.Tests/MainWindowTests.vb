@@ -18,7 +18,7 @@ Imports GMap.NET.WindowsForms
 ''' wizard) and driven through their own handlers; the uninstall run starts the program itself.
 ''' </summary>
 <Collection("Program")>
-Public Class Issue10Tests
+Public Class MainWindowTests
 
     Private Shared ReadOnly ChampDeMars As New PointLatLng(48.857, 2.296)
 

@@ -14,7 +14,7 @@ Imports GMap.NET.WindowsForms
 ''' services stand-in answers reverse geocoding and routes.
 ''' </summary>
 <Collection("Program")>
-Public Class Issue9Tests
+Public Class MarkersAndRoutesTests
     Implements IDisposable
 
     Private Shared ReadOnly Eiffel As New PointLatLng(48.85837, 2.294481)
