@@ -248,7 +248,7 @@ NextMarker:
         Dim routes As XmlNodeList = map.SelectNodes("Routes/Route")
 
         GMap1.Position = New PointLatLng(Convert.ToDouble(Decimal.Parse(position.GetAttribute("Lat"), nfi)), Convert.ToDouble(Decimal.Parse(position.GetAttribute("Lng"), nfi)))
-        m_CurrentMarker.Position = m_CurrentMarker.Position
+        m_CurrentMarker.Position = GMap1.Position
         GMap1.Zoom = Integer.Parse(position.GetAttribute("Zoom"))
         GMap1.MapProvider = Helpers.UmdMapType2GmapMapProvider(CType([Enum].Parse(GetType(Enums.MapTypeFlag), position.GetAttribute("MapServer"), ignoreCase:=True), Enums.MapTypeFlag))
 
@@ -389,8 +389,8 @@ NextMarker:
             If (v IsNot Nothing) Then
                 p = New PointLatLng(v.location.lat, v.location.lng)
                 Dim found As Boolean = False
-                For j As Integer = 0 To m_overlayMarkers.Markers.Count - 1
-                    If (m_overlayMarkers.Markers(j).Position = p) Then
+                For j As Integer = 0 To m_overlayForsquareMarkers.Markers.Count - 1
+                    If (m_overlayForsquareMarkers.Markers(j).Position = p) Then
                         found = True
                         Exit For
                     End If

@@ -209,7 +209,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub galSkins_GalleryItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.Ribbon.GalleryItemClickEventArgs)
+    Private Sub galSkins_GalleryItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.Ribbon.GalleryItemClickEventArgs) Handles galSkins.GalleryItemClick
         Try
             MyAppSettings.ApplicationStyle = e.Item.Tag
         Catch ex As Exception

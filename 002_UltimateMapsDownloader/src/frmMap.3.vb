@@ -119,7 +119,7 @@ Partial Public Class frmMap
                     ' A polygon is built from the two corners only when the area list is empty and
                     ' both corners are set. Otherwise the existing list is downloaded as it
                     ' stands.
-                    If Me.UmdProject.Polygons.Polygons.Count = 0 AndAlso (Not Me.UmdProject.TopLeftMarker.Position.IsEmpty) AndAlso (Not Me.UmdProject.BottomRightMarker.Position.IsEmpty) Then
+                    If Me.UmdProject.Polygons.Polygons.Count = 0 AndAlso Me.UmdProject.IsDownloadAreaSelectd Then
                         AddPolygon(Me.UmdProject.TopLeftMarker.Position, Me.UmdProject.BottomRightMarker.Position)
                     End If
                     If Me.UmdProject.Polygons.Polygons.Count <> 0 Then

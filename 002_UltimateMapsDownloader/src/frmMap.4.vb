@@ -42,6 +42,7 @@ Partial Public Class frmMap
                     Close()
 
                     Application.Exit()
+                    Return
 
                 End If
             End If

@@ -32,7 +32,7 @@ Public Class frmMeasureDialog
          ' Only the label is skipped outside Distance mode; the value is still stored so a later
          ' unit change can show it.
          If _measureMode = MeasureMode.Distance Then
-            lblPartialValue.Text = (_distance * _distIntoMeters).ToString("#, ###")
+            lblPartialValue.Text = (_distance * _distIntoMeters).ToString("#,##0.###")
          End If
       End Set
    End Property
@@ -47,7 +47,7 @@ Public Class frmMeasureDialog
       Set(value As Double)
          _totalDistance = value
          If _measureMode = MeasureMode.Distance Then
-            lblTotalValue.Text = (_totalDistance * _distIntoMeters).ToString("#, ###")
+            lblTotalValue.Text = (_totalDistance * _distIntoMeters).ToString("#,##0.###")
          End If
       End Set
    End Property
@@ -61,7 +61,7 @@ Public Class frmMeasureDialog
       End Get
       Set(value As Double)
          _currentArea = value
-         lblTotalArea.Text = (_currentArea * _areaIntoSquareMeters).ToString("#, ###")
+         lblTotalArea.Text = (_currentArea * _areaIntoSquareMeters).ToString("#,##0.###")
       End Set
    End Property
 

@@ -287,6 +287,15 @@ Public Class DownloadMapTests
     End Sub
 
     <Fact>
+    Public Sub DownloadSelectedArea_WithNoAreaOrCorners_WarnsInsteadOfOpeningTheDialog()
+        Using map As frmMap = LoadMap()
+            map.UmdProject.CurrentMarker.Position = Area1(0)
+            Assert.Equal({"Warning - Ultimate Maps Downloader"}, WithoutDialogs(Sub() Click(map, "Download Selected Area")))
+            Assert.Empty(map.UmdProject.Polygons.Polygons)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Options_AreSavedAtStart_AndComeBackWhenTheDialogOpensAgain()
         Dim original As frmDownloadMap = Open(Area1)
         Dim zooms As Long = MyAppSettings.ZoomLevels, servers As Long = MyAppSettings.DownloadServers

@@ -47,7 +47,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub MainWindow_Load_OpensTheFirstMapTab_ShowsTheOfflineState_AndListsTheSkinsToPick()
         Dim main As frmMain = MyAppForms.MainForm
-        Dim skin As String = DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName
+        Dim skin As String = DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName, style As String = MyAppSettings.ApplicationStyle
         Run(main, "frmMain_Load", main, EventArgs.Empty)
         Try
             Dim map As frmMap = main.MdiChildren.OfType(Of frmMap).Single()
@@ -60,8 +60,10 @@ Public Class MainWindowTests
             Assert.Contains(items, Function(i) i.Caption = "Seven Classic")
             Run(gallery, "Click", items.First(Function(i) i.Caption = "Black"))
             Assert.Equal("Black", DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName)
+            Assert.Equal("Black", MyAppSettings.ApplicationStyle)
         Finally
             DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName = skin
+            MyAppSettings.ApplicationStyle = style
             For Each child As Form In main.MdiChildren
                 child.Dispose()
             Next
@@ -295,6 +297,7 @@ Public Class MainWindowTests
 
             map.UmdProject.CurrentMarker.Position = ChampDeMars
             ClickMapItem(map, "FSQR_GetNearbyLocations")
+            ClickMapItem(map, "FSQR_GetNearbyLocations") ' a second search adds no copy of a venue shown
             Dim bar As FoursquareMarker = Venues(map).Single(Function(v) v.MarkerName = "Le Bar du Champ")
             Assert.StartsWith("25 Avenue de La Bourdonnais, Paris, France" & vbCrLf & "Wine Bar", bar.MarkerDescription)
             Assert.True(FoursquareMarker.IconImages.Images.ContainsKey("c32"))

@@ -420,6 +420,7 @@ Public Class MapWindowTests
 
         Assert.Equal("paris.xml", m_Form.Text)
         Assert.Equal(Eiffel, Map.Position)
+        Assert.Equal(Eiffel, Project.CurrentMarker.Position)
         Assert.Equal(13, Map.Zoom)
         Assert.Equal(Helpers.UmdMapType2GmapMapProvider(Enums.MapTypeFlag.OpenSeaMap).Id, Map.MapProvider.Id)
         Assert.Equal("OpenSeaMap", Status("lblMapServer"))

@@ -393,11 +393,11 @@ Public Class MarkersAndRoutesTests
         Mouse("GMap1_MouseUp", MouseButtons.Left, b)
         Mouse("GMap1_MouseMove", MouseButtons.None, b + New Size(0, 100))
         Dim total As Double = Map.MapProvider.Projection.GetDistance(Map.FromLocalToLatLng(a.X, a.Y), Map.FromLocalToLatLng(b.X, b.Y)) * 1000
-        Assert.Equal(total.ToString("#, ###"), Label("lblTotalValue"))
+        Assert.Equal(total, Double.Parse(Label("lblTotalValue")), 3)
         Assert.NotEqual("", Label("lblPartialValue").Trim())
 
         CType([Get](Dialog, "cmbUnits"), DevExpress.XtraEditors.ComboBoxEdit).SelectedIndex = 0
-        Assert.Equal((total / 1000).ToString("#, ###"), Label("lblTotalValue"))
+        Assert.Equal(total / 1000, Double.Parse(Label("lblTotalValue")), 3)
 
         Using img As Bitmap = CType(Map.ToImage(), Bitmap)
             Dim mid As Point = New Point((a.X + b.X) \ 2, (a.Y + b.Y) \ 2)
@@ -440,7 +440,7 @@ Public Class MarkersAndRoutesTests
         Assert.False(CBool([Get](m_Form.Measure, "m_Finished")))
         Run(Dialog, "btnClear_Click", Dialog, EventArgs.Empty)
         Assert.Empty(points)
-        Assert.Equal("", Label("lblTotalValue").Trim())
+        Assert.Equal("0", Label("lblTotalValue"))
 
         Run(Dialog, "SimpleButton1_Click", Dialog, EventArgs.Empty)
         Assert.False(m_Form.Measure.IsActive)
