@@ -30,14 +30,6 @@ Public Class MainWindowTests
         Return CType([Get](o, name), ucToggleSwitch)
     End Function
 
-
-    Private Shared Sub ClickMapItem(map As frmMap, tag As String)
-        Dim ribbon As RibbonControl = CType([Get](map, "RibbonControl1"), RibbonControl)
-        Dim item As BarItem = ribbon.Items.First(Function(i) tag.Equals(i.Tag))
-        Dim link As BarItemLink = ribbon.Pages.SelectMany(Function(p) p.Groups).SelectMany(Function(g) g.ItemLinks).First(Function(l) l.Item Is item)
-        Run(map, "RibbonControl1_ItemClick", ribbon, New ItemClickEventArgs(item, link))
-    End Sub
-
     Private Shared Function Venues(map As frmMap) As List(Of FoursquareMarker)
         Return map.UmdProject.FoursquareMarkers.Markers.OfType(Of FoursquareMarker).ToList()
     End Function
@@ -296,13 +288,13 @@ Public Class MainWindowTests
             Assert.All(items, Sub(i) Assert.NotNull(i.Image))
 
             map.UmdProject.CurrentMarker.Position = ChampDeMars
-            ClickMapItem(map, "FSQR_GetNearbyLocations")
-            ClickMapItem(map, "FSQR_GetNearbyLocations") ' a second search adds no copy of a venue shown
+            Click(map, "FSQR_GetNearbyLocations")
+            Click(map, "FSQR_GetNearbyLocations") ' a second search adds no copy of a venue shown
             Dim bar As FoursquareMarker = Venues(map).Single(Function(v) v.MarkerName = "Le Bar du Champ")
             Assert.StartsWith("25 Avenue de La Bourdonnais, Paris, France" & vbCrLf & "Wine Bar", bar.MarkerDescription)
             Assert.True(FoursquareMarker.IconImages.Images.ContainsKey("c32"))
 
-            ClickMapItem(map, "FSQR_GetNearbyTips")
+            Click(map, "FSQR_GetNearbyTips")
             Dim eiffel As FoursquareMarker = Venues(map).Single(Function(v) v.MarkerName = "Tour Eiffel")
             Assert.Contains("Buy the lift tickets online to skip the queue.", eiffel.MarkerDescription)
 
@@ -322,7 +314,7 @@ Public Class MainWindowTests
             Dim routeClicked As FieldInfo = GetType(frmMap).GetField("m_routeRightClick", Flags)
 
             routeClicked.SetValue(map, route)
-            ClickMapItem(map, "FSQR_GetNearbyLocations")
+            Click(map, "FSQR_GetNearbyLocations")
             Dim names As List(Of String) = Venues(map).Select(Function(v) v.MarkerName).ToList()
             Assert.Contains("Esplanade du Trocadéro", names)
             Assert.Contains("Pizzeria du Champ de Mars", names)
