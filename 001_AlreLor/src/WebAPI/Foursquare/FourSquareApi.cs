@@ -245,7 +245,7 @@ namespace AlreLor.WebAPI.Foursquare
 
             RestRequest request = new RestRequest
             {
-                Path = "users/tips/add"
+                Path = "tips/add"
             };
 
             request.AddParameter("oauth_token", OathToken);
@@ -270,10 +270,10 @@ namespace AlreLor.WebAPI.Foursquare
                 Authority = m_Authority
             };
 
-            // The tip id is appended as a path segment, and only the token goes with it.
+            // The tip id is a path segment before the action, and only the token goes with it.
             RestRequest request = new RestRequest
             {
-                Path = "tips/" + tipId
+                Path = "tips/" + tipId + "/marktodo"
             };
 
             request.AddParameter("oauth_token", OathToken);

@@ -48,9 +48,9 @@ namespace AlreLor.Web.API.Schema.Twitter {
         public int utc_offset { get; set; }
         
         /// <summary>
-        /// An int tops out at 2,147,483,647; id_str holds the id as text without that limit.
+        /// A long, since ids run past the 32-bit limit; id_str holds the same id as text.
         /// </summary>
-        public int id { get; set; }
+        public long id { get; set; }
         
         public bool profile_use_background_image { get; set; }
         
