@@ -187,6 +187,8 @@ Partial Public Class FoursquareMarker
 		Else
 			g.DrawImageUnscaled(img, LocalPosition.X, LocalPosition.Y)
 		End If
+		' The image list and the resources hand out a new bitmap on every call.
+		img.Dispose()
 	End Sub
 
 	Public ReadOnly Property Venue As AlreLor.Web.API.Schema.Foursquare.Venue

@@ -148,8 +148,8 @@ Private Sub SetApplicationStyle()
 			' Let's setup the holiday skins
 			Dim fromDate As DateTime
 			Dim toDate As DateTime
-			' Now is read once so every window below is compared against the same instant.
-			Dim now As DateTime = DateTime.Now
+			' Today's date is read once, so every window below is compared against the same day.
+			Dim now As DateTime = DateTime.Today
 
 			'Christmas Holiday Season (December 23 to January 7)
 			fromDate = DateTime.Today
@@ -162,8 +162,8 @@ Private Sub SetApplicationStyle()
 				fromDate = fromDate.AddYears(-1)
 				toDate = toDate.AddYears(-1)
 			End If
-			' Both bounds are midnight, so the last day counts only at 00:00. On 7 January at
-			' 09:00 this window no longer matches, and the same holds for the windows below.
+			' Both bounds and today are midnight, so the first and the last day count whole, here
+			' and in the windows below.
 			If now >= fromDate AndAlso now <= toDate Then
 				UserLookAndFeel.Default.SkinName = "Xmas 2008 Blue"
 				' The first matching window wins, and the user's chosen style is skipped for
@@ -258,8 +258,8 @@ Private Function UninstallCheck() As Boolean
 		' Only a map window points the tile cache at the program's folder, and this run opens none.
 		Using cacheOwner As New GMap.NET.WindowsForms.GMapControl With {.CacheLocation = MyAppSettings.CacheLocation}
 		End Using
-		' The cutoff lies far ahead, so every cached tile counts as older and is removed.
-		GMap.NET.GMaps.Instance.PrimaryCache.DeleteOlderThan(New Date(2030, 1, 1), Nothing)
+		' The cutoff is the latest date there is, so every cached tile counts as older and is removed.
+		GMap.NET.GMaps.Instance.PrimaryCache.DeleteOlderThan(Date.MaxValue, Nothing)
 		GMap.NET.GMaps.Instance.OptimizeMapDb("")
 
 		' Set only when the cleanup got this far without an exception.

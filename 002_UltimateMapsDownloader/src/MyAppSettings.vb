@@ -931,9 +931,8 @@ Public Class MyAppSettings
                 ' Moves a single bit left once for each trailing zero bit of EnabledMapServers.
                 ' Example: Enabled = 12 (binary 1100) gives 2, then 4, and stops with Enabled = 3,
                 ' returning 4. With the default mask 268435487, bit 0 is set, so the result is 1.
-                ' Precondition: EnabledMapServers must not be 0, since 0 Mod 2 stays 0 and the
-                ' loop would never end.
-                While (Enabled Mod 2) = 0
+                ' A mask of 0 has no enabled bit and leaves 1.
+                While Enabled <> 0 AndAlso (Enabled Mod 2) = 0
                     Defautvalue = Defautvalue << 1
                     Enabled = Enabled >> 1
                 End While

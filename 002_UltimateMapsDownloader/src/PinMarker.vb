@@ -18,12 +18,13 @@ Public Class PinMarker
 	Private m_img As System.Drawing.Bitmap = Nothing
 
 	''' <summary>
-	''' m_img stays Nothing until PinType is assigned, because the field initializer does not
-	''' run the setter. OnRender needs an image, so assign PinType first.
+	''' The field initializer does not run the setter, so the default Pin1 is assigned here to
+	''' give OnRender its image and offset.
 	''' </summary>
 	Public Sub New(ByVal pos As GMap.NET.PointLatLng)
 		MyBase.New(pos)
 		Me.Size = New Size(32, 32)
+		Me.PinType = m_pinType
 	End Sub
 
 	Public Property PinType() As PinTypeEnum

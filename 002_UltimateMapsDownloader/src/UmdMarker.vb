@@ -153,8 +153,8 @@ Public Class UmdMarker
 			Me.m_Category = value
 			' Reads m_Images directly, so the icons must already be loaded. A known category
 			' switches to 48x48 centred with offset (-24,-24), and an unknown one keeps 32x32
-			' at (-20,-30).
-			If Not m_Images.Images(value) Is Nothing Then
+			' at (-20,-30). "Start" and "End" are known by their flag images, as in IconImage.
+			If m_Images.Images.ContainsKey(If(value = "Start" OrElse value = "End", "9. Flags 4#" & value, value)) Then
 				Me.Size = New Size(48, 48)
 				Me.Offset = New Point(CInt((0 - Me.Size.Width) / 2), CInt((0 - Me.Size.Height) / 2))
 			End If
@@ -220,5 +220,7 @@ Public Class UmdMarker
 		If m_Images Is Nothing OrElse m_Images.Images.Count = 0 Then ReloadIconImages()
 		Dim bmp = IconImage
 		g.DrawImageUnscaled(bmp, LocalPosition.X, LocalPosition.Y)
+		' IconImage hands out a new bitmap on every call.
+		bmp.Dispose()
 	End Sub
 End Class

@@ -363,7 +363,7 @@ NextMarker:
                 m_overlayRoutes.Markers.Add([end])
                 m_RouteEnd = [end]
 
-                If (m_RouteStart Is Nothing) Then
+                If (p1 = m_RouteStart.Position) Then
                     m_RouteStart.Position = r.From
                 End If
                 m_RouteEnd.Position = r.To

@@ -256,11 +256,14 @@ Public Class frmDownloadMap
 
             For Each polygon As GMapPolygon In SelectedPolygons
                 m_CurrentArea += 1
+                ' The worker thread hands the dialog's controls to the thread that owns them.
+                Me.Invoke(New MethodInvoker(Sub()
                 Me.lblSelectedPolygons.Text = "Number of areas: " & Me.SelectedPolygons.Count & ". Current: " & m_CurrentArea
                 Me.nmbLeftTopLat.Value = polygon.Points(0).Lat
                 Me.nmbLeftTopLng.Value = polygon.Points(0).Lng
                 Me.nmbRightBottomLat.Value = polygon.Points(2).Lat
                 Me.nmbRightBottomLng.Value = polygon.Points(2).Lng
+                End Sub))
 
                 Dim FirstCorner As PointLatLng = New PointLatLng(Convert.ToDouble(nmbLeftTopLat.Value), Convert.ToDouble(nmbLeftTopLng.Value))
                 Dim SecondCorner As PointLatLng = New PointLatLng(Convert.ToDouble(nmbRightBottomLat.Value), Convert.ToDouble(nmbRightBottomLng.Value))
@@ -339,14 +342,16 @@ Public Class frmDownloadMap
                 p &= " Missing tiles due to downloading error or missing server images for large zoom levels: {2}."
             End If
 
-            ' Placeholder {2} appears only when errors exist; unused arguments are ignored. "%hh"
-            ' shows only the hours component, so a 26-hour run reads 02.
-            Helpers.ShowInfo(String.Format(p, m_CurrentTile, m_TotalTiles, m_TotalDownloadErrors, Me.SelectedPolygons.Count, Date.Now.Subtract(m_TimeStart).ToString("%hh\:mm\:ss")), "Information - Ultimate Maps Downloader")
+            ' Placeholder {2} appears only when errors exist; unused arguments are ignored. The
+            ' hours count whole days too, so a 26-hour run reads 26.
+            Dim took As TimeSpan = Date.Now.Subtract(m_TimeStart)
+            Helpers.ShowInfo(String.Format(p, m_CurrentTile, m_TotalTiles, m_TotalDownloadErrors, Me.SelectedPolygons.Count, Math.Floor(took.TotalHours).ToString("00") & took.ToString("\:mm\:ss")), "Information - Ultimate Maps Downloader")
             Me.lblStatus.Text = MyAppContext.ApplicationName
             btnRun.Text = "Start"
             btnRun.ImageIndex = 0
-            Me.grpLeftTop.Enabled = False
-            Me.grpRBot.Enabled = False
+            ' As at load: the corners can be edited only for a single area.
+            Me.grpLeftTop.Enabled = (Me.SelectedPolygons.Count = 1)
+            Me.grpRBot.Enabled = (Me.SelectedPolygons.Count = 1)
             Me.tabOptions.Enabled = Not Me.chkJustCacheTilesForOfflineUse.Checked
             Me.flgServers.Enabled = True
             Me.txtMapDescription.Enabled = True
@@ -656,10 +661,10 @@ Public Class frmDownloadMap
                                 If (m_bIgnoreErrors = False) Then
 
                                     If (Not Helpers.ShowConfirm(strError & " Do you want to continue with download and ignore each error (click No to cancel)?", "Confirm - Ultimate Maps Downloader")) Then
-                                        ' No rethrows into the Catch below, which counts and
-                                        ' reports the failure again. Yes sets m_bIgnoreErrors so
-                                        ' later errors are only logged.
-                                        Throw ex
+                                        ' No cancels the run as Stop does. Yes sets
+                                        ' m_bIgnoreErrors so later errors are only logged.
+                                        Me.BackgroundWorker1.CancelAsync()
+                                        Return
                                     Else
                                         m_bIgnoreErrors = True
                                     End If
@@ -810,6 +815,7 @@ Public Class frmDownloadMap
 
                         ' Resetting to Nothing makes the next block allocate a fresh bitmap, so no
                         ' tiles carry over between blocks.
+                        GraphicsLargerTileBitmap.Dispose()
                         LargerTileBitmap.Dispose()
                         LargerTileBitmap = Nothing
                         strTxt.Append(largerTilepath.Substring(largerTilepath.LastIndexOf("\") + 1))

@@ -274,7 +274,7 @@ Public Class frmMain
     End Sub
     ''' <summary>
     ''' Setting Owner keeps the dialog above the main window. The caller receives the dialog result
-    ''' unchanged.
+    ''' unchanged, and the dialog is disposed once it closes.
     ''' </summary>
     Public Function OpenDialogForm(ByRef frm As Form) As DialogResult
 
@@ -286,7 +286,9 @@ Public Class frmMain
         frm.MaximizeBox = False
         frm.ShowInTaskbar = False
 
-        Return frm.ShowDialog()
+        Using frm
+            Return frm.ShowDialog()
+        End Using
     End Function
     ''' <summary>
     ''' Only the OpenStreetMap family has an icon, image 4 "OpenStreet-icon.png". Any other type

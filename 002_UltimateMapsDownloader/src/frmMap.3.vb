@@ -215,11 +215,12 @@ Partial Public Class frmMap
                         If TypeOf m_markerRightClick Is FoursquareMarker Then
                             Helpers.ShowError("We are sorry but you can't edit Foursquare markers", "An ERROR has occurred (Ultimate Maps Downloader)") 'Show message that not editable
                         Else
-                            Dim frmMarkerDataEntry As New frmMarkerDataEntry
+                            Using frmMarkerDataEntry As New frmMarkerDataEntry
                             frmMarkerDataEntry.Marker = m_markerRightClick
                             If frmMarkerDataEntry.ShowDialog = Windows.Forms.DialogResult.OK Then
                                 GMap1.Invalidate()
                             End If
+                            End Using
                         End If
                     End If
 

@@ -91,7 +91,7 @@ Partial Public Class frmMap
 
                 marker.ToolTipMode = MarkerTooltipMode.Never
 
-                Dim selForm As New frmMarkerDataEntry
+                Using selForm As New frmMarkerDataEntry
                 selForm.Marker = marker
 
                 ' The marker is added to the project only if the data entry dialog returns OK. A
@@ -102,6 +102,7 @@ Partial Public Class frmMap
 
                     ShowMarkerInfo(marker)
                 End If
+                End Using
 
             ElseIf CType(sender, InDropDownGallery).GalleryDropDown Is galFSquare Then
 
@@ -151,6 +152,10 @@ Partial Public Class frmMap
                     ' it never affects more than the next click.
                     If Not m_PolygonJustClicked Then
                         UmdProject.CurrentMarker.Position = GMap1.FromLocalToLatLng(e.X, e.Y)
+                        ' The location menu works at the clicked point, not at an earlier
+                        ' right-clicked marker or route.
+                        m_routeRightClick = Nothing
+                        m_markerRightClick = Nothing
 
                         popmenuLocation.ShowPopup(Cursor.Position)
                     End If
@@ -173,6 +178,8 @@ Partial Public Class frmMap
             Else
 
                 UmdProject.CurrentMarker.Position = GMap1.FromLocalToLatLng(e.X, e.Y)
+                m_routeRightClick = Nothing
+                m_markerRightClick = Nothing
 
                 popmenuLocation.ShowPopup(Cursor.Position)
             End If
@@ -366,6 +373,8 @@ Partial Public Class frmMap
                 If item Is UmdProject.CurrentMarker And e.Button = MouseButtons.Right Then
 
                     UmdProject.CurrentMarker.Position = GMap1.FromLocalToLatLng(e.X, e.Y)
+                    m_routeRightClick = Nothing
+                    m_markerRightClick = Nothing
 
                     popmenuLocation.ShowPopup(Cursor.Position)
 

@@ -196,6 +196,7 @@ Partial Public Class frmMap
                 If GroupItem Is Nothing Then
                     GroupItem = New GalleryItemGroup
                     GroupItem.Caption = gName
+                    GroupItem.Tag = catId
                     .Groups.Add(GroupItem)
                 End If
 
@@ -275,7 +276,8 @@ Partial Public Class frmMap
             sDefaultExt = "*.pdf"
             sDefaultFilter = "Portable Document Format (*.pdf)|*.pdf|Excel 2007 files (*.xlsx)|*.xlsx|Excel files (*.xls)|*.xls|Word RTF file (*.rtf)|*.rtf|Html File (*.html)|*.html|MHT File (*.mht)|*.mht|Jpeg Image (*.jpg)|*.jpg|Text CSV File (*.csv)|*.csv|Text File (*.txt)|*.txt|All files (*.*)|*.*"
 
-            With New SaveFileDialog()
+            Using sfd As New SaveFileDialog()
+            With sfd
 
                 ' Characters that are invalid in file names are replaced with spaces, so the
                 ' window title can serve as the suggested file name.
@@ -289,12 +291,14 @@ Partial Public Class frmMap
                 sFilePath = .FileName
                 bSave = True
             End With
+            End Using
         End If
 
         ' Serialises print jobs because they share m_PrintImage.
         SyncLock Me
             ' Clearing the cache makes this job capture the map as it looks now instead of reusing
-            ' an earlier snapshot.
+            ' an earlier snapshot, which is disposed.
+            If m_PrintImage IsNot Nothing Then m_PrintImage.Dispose()
             m_PrintImage = Nothing
             Dim PrintingSystem1 As New PrintingSystem
             PrintingSystem1.Document.Name = Me.Text.ReplaceAll(System.IO.Path.GetInvalidFileNameChars, " ")

@@ -287,6 +287,51 @@ Public Class DownloadMapTests
     End Sub
 
     <Fact>
+    Public Sub TileError_AnsweredNo_CancelsTheRunAfterOneQuestionAndOneCountedError()
+        Dim dlg As frmDownloadMap = Open(Area2)
+        SetOptions(dlg, Enums.MapTypeFlag.OpenStreet4U, Enums.ZoomLevels.Zoom10, Enums.ImageTypes.Jpg, 4, "chkSaveDownloadedTilesontheDisk")
+        ' working offline with nothing cached: every tile fails; closing the question answers No
+        GMaps.Instance.Mode = AccessMode.CacheOnly
+
+        Assert.Equal({"Confirm - Ultimate Maps Downloader"}, Download(dlg, ImageFormat.Jpeg))
+
+        Assert.Equal(1, [Get](dlg, "m_TotalDownloadErrors"))
+        Assert.Equal(1, [Get](dlg, "m_CurrentTile"))
+    End Sub
+
+    <Fact>
+    Public Sub Start_RunsOnTheWorkerThread_ShowsTheAreasCornersOnTheDialogsThread_AndASingleAreaStaysEditable()
+        Dim dlg As frmDownloadMap = Open(Area1)
+        SetOptions(dlg, OSM, Enums.ZoomLevels.Zoom8, Enums.ImageTypes.Png, 0, "chkJustCacheTilesForOfflineUse", "chkIgnoreErrors")
+        Dim corner As NumericUpDown = Ctl(Of NumericUpDown)(dlg, "nmbLeftTopLat")
+        corner.Value = 0
+        Dim threads As New List(Of Integer)
+        AddHandler corner.ValueChanged, Sub() threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+        dlg.GetType.GetField("m_TotalTiles", Flags).SetValue(dlg, Run(dlg, "GetTotalNumberOfTiles"))
+        Dim worker As BackgroundWorker = CType([Get](dlg, "BackgroundWorker1"), BackgroundWorker)
+        ' as under Application.Run, the worker reports to the dialog's thread
+        Dim context As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        Try
+            Assert.Equal({"Information - Ultimate Maps Downloader", "Confirm - Ultimate Maps Downloader"}, WithoutDialogs(
+                Sub()
+                    worker.RunWorkerAsync()
+                    While worker.IsBusy
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(20)
+                    End While
+                End Sub))
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(context)
+        End Try
+
+        Assert.Equal(2, [Get](dlg, "m_CurrentTile"))
+        Assert.Equal(CDec(Area1(0).Lat), corner.Value)
+        Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, threads)
+        Assert.True(Ctl(Of Control)(dlg, "grpLeftTop").Enabled AndAlso Ctl(Of Control)(dlg, "grpRBot").Enabled)
+    End Sub
+
+    <Fact>
     Public Sub DownloadSelectedArea_WithNoAreaOrCorners_WarnsInsteadOfOpeningTheDialog()
         Using map As frmMap = LoadMap()
             map.UmdProject.CurrentMarker.Position = Area1(0)

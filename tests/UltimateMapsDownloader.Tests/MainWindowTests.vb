@@ -321,7 +321,13 @@ Public Class MainWindowTests
             Assert.DoesNotContain("British Museum", names)
 
             map.UmdProject.FoursquareMarkers.Markers.Clear()
-            map.UmdProject.CurrentMarker.Position = ChampDeMars
+            ' the route clicked again, then a right click on the map at the Champ de Mars
+            Dim gmap As GMapControl = CType([Get](map, "GMap1"), GMapControl)
+            gmap.Zoom = 17
+            gmap.Position = ChampDeMars
+            Run(map, "GMap1_OnRouteClick", route, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+            Dim p As GPoint = gmap.FromLatLngToLocal(ChampDeMars)
+            Run(map, "GMap1_MouseClick", gmap, New MouseEventArgs(MouseButtons.Right, 1, CInt(p.X), CInt(p.Y), 0))
             Dim gallery As GalleryDropDown = CType([Get](map, "galFSquare"), GalleryDropDown)
             Dim food As GalleryItem = gallery.Gallery.Groups.SelectMany(Function(g) g.Items).First(Function(i) CStr(i.Tag) = "c2")
             Run(map, "galPOI_GalleryItemClick", gallery.Gallery, New GalleryItemClickEventArgs(food, gallery.Gallery))

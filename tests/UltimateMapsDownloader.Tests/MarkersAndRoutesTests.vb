@@ -172,6 +172,33 @@ Public Class MarkersAndRoutesTests
     End Sub
 
     <Fact>
+    Public Sub PoiGallery_AddsTheCategoryAtTheRightClickedPoint_AlsoAfterAVenueWasRightClicked()
+        Project.Foursquare_GetNearbyVenues(Eiffel)
+        RightClickMarker(Project.FoursquareMarkers.Markers.OfType(Of FoursquareMarker).First())
+        Mouse("GMap1_MouseClick", MouseButtons.Right, Local(Louvre))
+        Dim gallery As GalleryDropDown = CType([Get](m_Form, "galPOI"), GalleryDropDown)
+        WithIcons(Sub()
+                      Run(m_Form, "LoadToolbarPOIs")
+                      Dim hotel As GalleryItem = gallery.Gallery.Groups.SelectMany(Function(g) g.Items).First(Function(i) CStr(i.Tag) = "1. Places#Hotel")
+                      ' the data entry dialog is answered OK
+                      Using ok As New Windows.Forms.Timer With {.Interval = 200}
+                          AddHandler ok.Tick, Sub()
+                                                  For Each f As frmMarkerDataEntry In Application.OpenForms.OfType(Of frmMarkerDataEntry)().ToList()
+                                                      Run(f, "btnOK_Click", f, EventArgs.Empty)
+                                                  Next
+                                              End Sub
+                          ok.Start()
+                          Run(m_Form, "galPOI_GalleryItemClick", gallery.Gallery, New GalleryItemClickEventArgs(hotel, gallery.Gallery))
+                      End Using
+                  End Sub)
+
+        Dim m As UmdMarker = UmdMarkers().Single()
+        Assert.Equal(Map.FromLocalToLatLng(Local(Louvre).X, Local(Louvre).Y), m.Position)
+        Assert.Equal({"Hotel", "1. Places#Hotel"}, {m.MarkerName, m.Category})
+        Assert.StartsWith("Hotel - ", m.ToolTipText)
+    End Sub
+
+    <Fact>
     Public Sub MarkerDataEntry_OkWritesTheFieldsBack_AndCancelLeavesTheMarker()
         Dim m As New UmdMarker(Eiffel) With {.MarkerName = "Old", .MarkerDescription = "Old text"}
         Using f As New frmMarkerDataEntry With {.Marker = m}
@@ -281,6 +308,15 @@ Public Class MarkersAndRoutesTests
         Assert.Equal(2, ends.Count)
         Assert.EndsWith("(" & routes(1).Distance.ToString("#,##0.00") & " km)", ends(1).ToolTipText)
         Assert.StartsWith("France" & vbCrLf & "6 Parvis Notre-Dame, Paris", ends(1).ToolTipText)
+    End Sub
+
+    <Fact>
+    Public Sub Pin_WithTheDefaultPinType_DrawsTheNeedle()
+        Dim pin As New PinMarker(Eiffel)
+        Assert.Equal(New Point(-15, -30), pin.Offset)
+        Using canvas As New Bitmap(64, 64), g As Graphics = Graphics.FromImage(canvas)
+            pin.OnRender(g)
+        End Using
     End Sub
 
     <Fact>

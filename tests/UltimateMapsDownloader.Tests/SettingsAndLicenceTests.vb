@@ -34,6 +34,11 @@ Public Class SettingsAndLicenceTests
         MyAppSettings.EnabledMapServers = Enums.MapTypeFlag.OpenCycleTransportMap Or Enums.MapTypeFlag.OpenCycleLandscapeMap
         Try
             Assert.Equal(Enums.MapTypeFlag.OpenCycleTransportMap, MyAppSettings.DefaultMapServer)
+            ' a stored mask with no server enabled gives the first server instead of hanging
+            MyAppSettings.EnabledMapServers = 0
+            Dim reading As Threading.Tasks.Task(Of Enums.MapTypeFlag) = Threading.Tasks.Task.Run(Function() MyAppSettings.DefaultMapServer)
+            Assert.True(reading.Wait(5000))
+            Assert.Equal(Enums.MapTypeFlag.OpenStreetMap, reading.Result)
         Finally
             MyAppSettings.EnabledMapServers = 268435487L
         End Try
