@@ -3,7 +3,6 @@ Imports System.Configuration
 Imports System.Windows.Forms
 Imports DevExpress.Utils
 Imports AlreLor.ApplicationBuildingBlocks
-Imports AlreLor.ApplicationBuildingBlocksVB
 Imports DevExpress.LookAndFeel
 
 Public Class MyAppContext

@@ -2,11 +2,7 @@ Imports System.ComponentModel
 Imports DevExpress.XtraEditors.Repository
 Imports GMap.NET
 Imports GMap.NET.WindowsForms
-Imports AlreLor.ApplicationBuildingBlocks.Utilities
-Imports AlreLor.ApplicationBuildingBlocksVB.Helpers
-Imports AlreLor.ApplicationBuildingBlocksVB.Licensing
 Imports UltimateMapsDownloader.Helpers
-Imports UltimateMapsDownloader.Utilities
 
 
 Public Class frmMain

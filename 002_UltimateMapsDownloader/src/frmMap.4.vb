@@ -6,7 +6,6 @@ Imports GMap.NET.WindowsForms
 Imports DevExpress.LookAndFeel
 Imports GMap.NET.Projections
 Imports GMap.NET
-Imports AlreLor.ApplicationBuildingBlocksVB
 Imports DevExpress.XtraEditors.Repository
 Imports DevExpress.XtraEditors
 Imports DevExpress.Utils

@@ -6,7 +6,6 @@ Imports GMap.NET.MapProviders
 Imports GMap.NET.WindowsForms
 Imports DevExpress.XtraBars
 Imports DevExpress.XtraEditors
-Imports AlreLor.Web.API.GeoNames
 Imports System.Device.Location
 Imports DevExpress.LookAndFeel
 Imports DevExpress.XtraBars.Ribbon
