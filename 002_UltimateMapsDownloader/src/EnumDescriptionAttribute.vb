@@ -16,9 +16,9 @@ Public Class EnumDescriptionAttribute
     ''' <summary>
     ''' Constructors.
     ''' </summary>
-    ''' <param name="strPrinterName"></param>
-    Public Sub New(ByVal strPrinterName As String)
-        m_strDescription = strPrinterName
+    ''' <param name="strDescription"></param>
+    Public Sub New(ByVal strDescription As String)
+        m_strDescription = strDescription
     End Sub
 
 #End Region
