@@ -46,7 +46,6 @@ Public Class PrintingTextLink
     Protected Overrides Sub CreateDetail(ByVal graph As BrickGraphics)
         ' The size is fixed and not measured from the text.
         Dim r = New RectangleF(0, 0, 500, 50)
-        Dim printText = m_Text
-        graph.DrawString(printText, Color.Black, r, BorderSide.None)
+        graph.DrawString(m_Text, Color.Black, r, BorderSide.None)
     End Sub
 End Class
