@@ -290,9 +290,9 @@ Partial Public Class frmMap
     Private Sub GMap1_OnTileLoadStart() Handles GMap1.OnTileLoadStart
         ' Many start events arrive while tiles load. Only the first one after a completion starts
         ' the working animation.
-        If Not m_NumberOfTilesDownloading Then 'otherwise it will be called many times when aggregates many images
+        If Not m_TilesLoading Then 'otherwise it will be called many times when aggregates many images
 
-            m_NumberOfTilesDownloading = True
+            m_TilesLoading = True
 
             MainForm.AnimationWorkingStoped = False
         End If
@@ -301,8 +301,8 @@ Partial Public Class frmMap
     Private Sub GMap1_OnTileLoadComplete() Handles GMap1.OnTileLoadComplete
 
         ' Only the first completion after a start stops the animation.
-        If m_NumberOfTilesDownloading Then 'otherwise it will be called many times!
-            m_NumberOfTilesDownloading = False
+        If m_TilesLoading Then 'otherwise it will be called many times!
+            m_TilesLoading = False
 
             MainForm.AnimationWorkingStoped = True
         End If

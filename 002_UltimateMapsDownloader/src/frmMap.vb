@@ -85,7 +85,7 @@ Partial Public Class frmMap
 
     Private m_ToolTipLastLocation As GMap.NET.WindowsForms.GMapMarker = Nothing
 
-    Private m_NumberOfTilesDownloading As Boolean = False
+    Private m_TilesLoading As Boolean = False
 
     ''' <summary>
     ''' Contains all the downloads by region and sub project by region
