@@ -242,26 +242,26 @@ Partial Public Class frmMap
                         If (Helpers.ShowConfirm("Are you sure you want to remove this route?", "Confirm - Ultimate Maps Downloader")) Then
 
                             ' 1. Remove route start/end markers
-                            Dim objMarker1 As GMapMarker = Nothing
-                            Dim objMarker2 As GMapMarker = Nothing
+                            Dim objRouteEndMarker As GMapMarker = Nothing
+                            Dim objRouteStartMarker As GMapMarker = Nothing
                             ' Finds the end pin at the route's To point and the start pin at its
                             ' From point. Only the first match of each is kept.
                             For Each itmMarker As GMapMarker In Me.UmdProject.Routes.Markers
                                 If TypeOf itmMarker Is PinMarker Then
                                     ' Route end
                                     If itmMarker.Position = m_routeRightClick.To AndAlso CType(itmMarker, PinMarker).PinType = PinMarker.PinTypeEnum.PinRouteEnd Then
-                                        If objMarker1 Is Nothing Then objMarker1 = itmMarker
+                                        If objRouteEndMarker Is Nothing Then objRouteEndMarker = itmMarker
                                         ' Route start
                                     ElseIf itmMarker.Position = m_routeRightClick.From AndAlso CType(itmMarker, PinMarker).PinType = PinMarker.PinTypeEnum.PinRouteStart Then
-                                        If objMarker2 Is Nothing Then objMarker2 = itmMarker
+                                        If objRouteStartMarker Is Nothing Then objRouteStartMarker = itmMarker
                                     End If
                                 End If
                             Next
 
                             ' Removal happens after the loop, because removing inside the For Each
                             ' would change the collection being enumerated.
-                            If objMarker1 IsNot Nothing Then Me.UmdProject.Routes.Markers.Remove(objMarker1)
-                            If objMarker2 IsNot Nothing Then Me.UmdProject.Routes.Markers.Remove(objMarker2)
+                            If objRouteEndMarker IsNot Nothing Then Me.UmdProject.Routes.Markers.Remove(objRouteEndMarker)
+                            If objRouteStartMarker IsNot Nothing Then Me.UmdProject.Routes.Markers.Remove(objRouteStartMarker)
 
                             ' 2. Remove route
                             Me.UmdProject.Routes.Routes.Remove(m_routeRightClick)
