@@ -78,10 +78,10 @@ Partial Public Class frmMap
                 ' When the right-clicked marker is a venue, its name and tooltip are copied in
                 ' place of the gallery category text.
                 If Not m_markerRightClick Is Nothing AndAlso TypeOf m_markerRightClick Is FoursquareMarker Then
-                    Dim m As FoursquareMarker = m_markerRightClick
+                    Dim oFoursquareMarker As FoursquareMarker = m_markerRightClick
 
-                    marker.MarkerName = m.MarkerName
-                    marker.ToolTipText = m.ToolTipText
+                    marker.MarkerName = oFoursquareMarker.MarkerName
+                    marker.ToolTipText = oFoursquareMarker.ToolTipText
                 Else
                     ' Takes the text after the first "#" in the tag. With no "#", IndexOf returns
                     ' -1, so the whole tag is used.
@@ -110,18 +110,18 @@ Partial Public Class frmMap
 
                     UmdProject.Foursquare_GetNearbyVenues(UmdProject.CurrentMarker.Position, e.Item.Tag, 50)
                 Else
-                    Dim i, iCounts As Integer
+                    Dim i, iGridSize As Integer
                     ' Integer assignment rounds the quotient to even, so 100 points give a step of
                     ' 10 and 25 points give 2. Routes under 5 points round to 0 and fall back to a
                     ' step of 3.
-                    iCounts = m_routeRightClick.Points.Count / 10
-                    If iCounts = 0 Then iCounts = 3
+                    iGridSize = m_routeRightClick.Points.Count / 10
+                    If iGridSize = 0 Then iGridSize = 3
 
                     For i = 0 To m_routeRightClick.Points.Count - 1
                         ' The first and last points are always queried, plus every step-th index.
                         ' A 100-point route queries indices 0, 10, …, 90 and 99, which is 11
                         ' calls, each with a smaller last argument than the single-point search.
-                        If i = 0 OrElse i Mod iCounts = 0 OrElse i = (m_routeRightClick.Points.Count - 1) Then
+                        If i = 0 OrElse i Mod iGridSize = 0 OrElse i = (m_routeRightClick.Points.Count - 1) Then
                             UmdProject.Foursquare_GetNearbyVenues(m_routeRightClick.Points(i), e.Item.Tag, 20)
 
                         End If
@@ -500,7 +500,7 @@ Partial Public Class frmMap
             m_ToolTipLastLocation = Nothing
         End If
 
-        Dim pp As GMap.NET.GPoint = GMap1.FromLatLngToLocal(marker.Position)
+        Dim markerPoint As GMap.NET.GPoint = GMap1.FromLatLngToLocal(marker.Position)
 
         args.Title = sTitle
         args.ToolTip = sContent
@@ -509,7 +509,7 @@ Partial Public Class frmMap
             Clipboard.SetText(sTitle & vbCrLf & sContent)
         End If
 
-        ToolTipController1.ShowHint(args, GMap1.PointToScreen(New Point(pp.X, pp.Y)))
+        ToolTipController1.ShowHint(args, GMap1.PointToScreen(New Point(markerPoint.X, markerPoint.Y)))
 
     End Sub
     Private Sub HideLocationInfo()
@@ -554,7 +554,7 @@ Partial Public Class frmMap
 
 #Region "Private Functions"
     Private Sub FindLocation()
-        Dim idx As Integer
+        Dim iStatus As Integer
 
         Dim szKeyWord As String = Convert.ToString(txtKeyWord.EditValue).Trim
         If szKeyWord = "" Then
@@ -563,8 +563,8 @@ Partial Public Class frmMap
         End If
 
         ' A search counts as found only when the geocoder returns G_GEO_SUCCESS.
-        idx = GMap1.SetPositionByKeywords(szKeyWord)
-        If idx <> GeoCoderStatusCode.G_GEO_SUCCESS Then
+        iStatus = GMap1.SetPositionByKeywords(szKeyWord)
+        If iStatus <> GeoCoderStatusCode.G_GEO_SUCCESS Then
             ShowWarning("We are sorry, but we can't find location for these keywords!", "Warning - Ultimate Maps Downloader")
             Return
         End If
@@ -603,10 +603,10 @@ Partial Public Class frmMap
         ' Top-left takes the larger latitude and smaller longitude. For markers (10,20) and (30,5)
         ' the corners are (30,5) and (10,20).
         Dim TopLeft As PointLatLng = New PointLatLng(Math.Max(UmdProject.TopLeftMarker.Position.Lat, UmdProject.BottomRightMarker.Position.Lat), Math.Min(UmdProject.TopLeftMarker.Position.Lng, UmdProject.BottomRightMarker.Position.Lng))
-        Dim RightButton As PointLatLng = New PointLatLng(Math.Min(UmdProject.TopLeftMarker.Position.Lat, UmdProject.BottomRightMarker.Position.Lat), Math.Max(UmdProject.TopLeftMarker.Position.Lng, UmdProject.BottomRightMarker.Position.Lng))
+        Dim BottomRight As PointLatLng = New PointLatLng(Math.Min(UmdProject.TopLeftMarker.Position.Lat, UmdProject.BottomRightMarker.Position.Lat), Math.Max(UmdProject.TopLeftMarker.Position.Lng, UmdProject.BottomRightMarker.Position.Lng))
         ' Width is the longitude span and height is the latitude span, both positive. The example
         ' above gives width 15 and height 20.
-        Dim selectedArea As RectLatLng = New RectLatLng(TopLeft.Lat, TopLeft.Lng, Math.Abs(RightButton.Lng - TopLeft.Lng), Math.Abs(RightButton.Lat - TopLeft.Lat))
+        Dim selectedArea As RectLatLng = New RectLatLng(TopLeft.Lat, TopLeft.Lng, Math.Abs(BottomRight.Lng - TopLeft.Lng), Math.Abs(BottomRight.Lat - TopLeft.Lat))
         GMap1.SelectedArea = selectedArea
     End Sub
 
@@ -620,12 +620,12 @@ Partial Public Class frmMap
 
             ' The map is captured before the dialog opens, so the saved image shows the view at
             ' that moment. It is disposed even if the user cancels.
-            Dim tmp As System.Drawing.Image = GMap1.ToImage()
-            If Not tmp Is Nothing Then
-                Using (tmp)
+            Dim mapImage As System.Drawing.Image = GMap1.ToImage()
+            If Not mapImage Is Nothing Then
+                Using (mapImage)
                     If sdialLog.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-                        tmp.Save(sdialLog.FileName, If(sdialLog.FileName.ToLower.EndsWith(".jpg"), Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
+                        mapImage.Save(sdialLog.FileName, If(sdialLog.FileName.ToLower.EndsWith(".jpg"), Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
 
                         MyAppContext.StatusBarText = "Saving: " & sdialLog.FileName
 
