@@ -105,8 +105,8 @@ Partial Public Class frmMap
             lstZoomLevels.ShowChecks = True
             ' Zoom levels are appended in enum value order.
             For Each Type As Integer In [Enum].GetValues(GetType(Enums.ZoomLevels))
-                Dim tmpzoom = CType(Type, Enums.ZoomLevels)
-                lstZoomLevels.Strings.Add(EnumDescriptionAttribute.GetEnumDescription(tmpzoom))
+                Dim zoomLevel = CType(Type, Enums.ZoomLevels)
+                lstZoomLevels.Strings.Add(EnumDescriptionAttribute.GetEnumDescription(zoomLevel))
             Next
         End With
     End Sub
@@ -393,8 +393,8 @@ Partial Public Class frmMap
     ''' </summary>
     Private Sub link_CreateDetailArea(sender As Object, e As CreateAreaEventArgs)
         If m_PrintImage Is Nothing Then m_PrintImage = GMap1.ToImage
-        Dim brw2 As New DevExpress.XtraPrinting.ImageBrick With {.SizeMode = DevExpress.XtraPrinting.ImageSizeMode.Squeeze, .BorderWidth = 0.0F, .Image = m_PrintImage}
-        e.Graph.DrawBrick(brw2, New RectangleF(0, 0, e.Graph.ClientPageSize.Width, e.Graph.ClientPageSize.Height))
+        Dim brick As New DevExpress.XtraPrinting.ImageBrick With {.SizeMode = DevExpress.XtraPrinting.ImageSizeMode.Squeeze, .BorderWidth = 0.0F, .Image = m_PrintImage}
+        e.Graph.DrawBrick(brick, New RectangleF(0, 0, e.Graph.ClientPageSize.Width, e.Graph.ClientPageSize.Height))
     End Sub
 
 #End Region ' Form Management
