@@ -17,8 +17,7 @@ Partial Public Class frmMap
             ' text that is not a number.
             Dim lat As Double = Double.Parse(txtLat.EditValue)
             Dim [long] As Double = Double.Parse(txtLng.EditValue)
-            Dim currentLocation As New PointLatLng(lat, [long])
-            Return currentLocation
+            Return New PointLatLng(lat, [long])
         End Get
         Set(ByVal value As PointLatLng)
             ' The setter stores the raw Double values, so reading them back relies on the

@@ -606,8 +606,7 @@ Partial Public Class frmMap
         Dim BottomRight As PointLatLng = New PointLatLng(Math.Min(UmdProject.TopLeftMarker.Position.Lat, UmdProject.BottomRightMarker.Position.Lat), Math.Max(UmdProject.TopLeftMarker.Position.Lng, UmdProject.BottomRightMarker.Position.Lng))
         ' Width is the longitude span and height is the latitude span, both positive. The example
         ' above gives width 15 and height 20.
-        Dim selectedArea As RectLatLng = New RectLatLng(TopLeft.Lat, TopLeft.Lng, Math.Abs(BottomRight.Lng - TopLeft.Lng), Math.Abs(BottomRight.Lat - TopLeft.Lat))
-        GMap1.SelectedArea = selectedArea
+        GMap1.SelectedArea = New RectLatLng(TopLeft.Lat, TopLeft.Lng, Math.Abs(BottomRight.Lng - TopLeft.Lng), Math.Abs(BottomRight.Lat - TopLeft.Lat))
     End Sub
 
 #End Region
