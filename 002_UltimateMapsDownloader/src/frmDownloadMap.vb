@@ -9,7 +9,7 @@ Imports System.Text
 Public Class frmDownloadMap
     Private Const c_Language As String = "en"
     Private c_maxServers As Integer = 28
-    Private m_ImageFormat1 As System.Drawing.Imaging.ImageFormat = System.Drawing.Imaging.ImageFormat.Jpeg
+    Private m_ImageFormat As System.Drawing.Imaging.ImageFormat = System.Drawing.Imaging.ImageFormat.Jpeg
     Private m_TotalTiles As Integer = 0
     Private m_TotalDownloadErrors As Integer = 0
     Private m_CurrentTile As Integer = 0
@@ -23,8 +23,8 @@ Public Class frmDownloadMap
         Get
             ' The worker reads the format while saving, and it stays fixed for a run because it is
             ' only set before RunWorkerAsync.
-            SyncLock m_ImageFormat1
-                Return m_ImageFormat1
+            SyncLock m_ImageFormat
+                Return m_ImageFormat
             End SyncLock
         End Get
     End Property
@@ -33,7 +33,7 @@ Public Class frmDownloadMap
         Get
             ' Standard formats give names like "Jpeg" or "Tiff"; this yields "jpg", "Png", "gif",
             ' "bmp" or "tiff".
-            Dim ext As String = m_ImageFormat1.ToString.ToLower
+            Dim ext As String = m_ImageFormat.ToString.ToLower
 
             If (ext = "jpeg") Then
                 ext = "jpg"
@@ -204,19 +204,19 @@ Public Class frmDownloadMap
                     MyAppForms.MainForm.CloseWaitForm()
                 End Try
 
-                ' The format is fixed here, before the worker starts, and m_ImageFormat1 is not
+                ' The format is fixed here, before the worker starts, and m_ImageFormat is not
                 ' assigned anywhere else.
                 Select Case CType(Me.ddlImageFormat.EditValue, Enums.ImageTypes)
                     Case Enums.ImageTypes.JPG
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Jpeg
+                        Me.m_ImageFormat = Imaging.ImageFormat.Jpeg
                     Case Enums.ImageTypes.PNG
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Png
+                        Me.m_ImageFormat = Imaging.ImageFormat.Png
                     Case Enums.ImageTypes.GIF
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Gif
+                        Me.m_ImageFormat = Imaging.ImageFormat.Gif
                     Case Enums.ImageTypes.BMP
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Bmp
+                        Me.m_ImageFormat = Imaging.ImageFormat.Bmp
                     Case Enums.ImageTypes.TIFF
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Tiff
+                        Me.m_ImageFormat = Imaging.ImageFormat.Tiff
                     Case Else
                         Throw New Exception("Unknown image format")
                 End Select

@@ -71,7 +71,7 @@ Public Class DownloadMapTests
     ''' worker's DoWork. Returns the captions of modal dialogs that opened meanwhile.
     ''' </summary>
     Private Shared Function Download(dlg As frmDownloadMap, format As ImageFormat) As List(Of String)
-        dlg.GetType.GetField("m_ImageFormat1", Flags).SetValue(dlg, format)
+        dlg.GetType.GetField("m_ImageFormat", Flags).SetValue(dlg, format)
         dlg.GetType.GetField("m_TotalTiles", Flags).SetValue(dlg, Run(dlg, "GetTotalNumberOfTiles"))
         Return WithoutDialogs(Sub() Run(dlg, "BackgroundWorker1_DoWork", [Get](dlg, "BackgroundWorker1"), New DoWorkEventArgs(Nothing)))
     End Function
@@ -165,7 +165,7 @@ Public Class DownloadMapTests
         Next
 
         ' after a GIF download the sample shows the pattern with the dialog's fixed sample values
-        dlg.GetType.GetField("m_ImageFormat1", Flags).SetValue(dlg, ImageFormat.Gif)
+        dlg.GetType.GetField("m_ImageFormat", Flags).SetValue(dlg, ImageFormat.Gif)
         Ctl(Of ComboBox)(dlg, "cmbTileName").Text = ""
         Ctl(Of ComboBox)(dlg, "cmbTileName").Text = CStr(items(4))
         Assert.Equal("C:\maps\OpenStretMap_10_13232_11221.gif", Ctl(Of Label)(dlg, "lblSampleTileName").Text)
