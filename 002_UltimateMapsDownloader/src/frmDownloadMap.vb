@@ -157,7 +157,7 @@ Public Class frmDownloadMap
             Me.nmbLargerTileSize.Value = MyAppSettings.nmbLargerTileSize
             Me.lblSelectedPolygons.Text = "Number of areas: " & Me.SelectedPolygons.Count
 
-            Me.FillTleNamePatterns()
+            Me.FillTileNamePatterns()
         Catch ex As Exception
             MyAppContext.HandleException(ex)
         End Try
@@ -471,7 +471,7 @@ Public Class frmDownloadMap
         Dim JustCacheTiles As Boolean = False
         Dim ReverseOrderOfXaxis As Boolean = False
         Dim ReverseOrderOfYaxis As Boolean = False
-        Dim DrawRouters As Boolean = False
+        Dim DrawRoutes As Boolean = False
         Dim DrawMarkers As Boolean = False
         Dim DrawMarkerInfo As Boolean = False
 
@@ -480,7 +480,7 @@ Public Class frmDownloadMap
         JustCacheTiles = Me.chkJustCacheTilesForOfflineUse.Checked
         ReverseOrderOfXaxis = Me.chkReverseOrderXaxis.Checked
         ReverseOrderOfYaxis = Me.chkReverseOrderYaxis.Checked
-        DrawRouters = Me.chkDrawRoutes.Checked
+        DrawRoutes = Me.chkDrawRoutes.Checked
         DrawMarkers = Me.chkDrawMarkers.Checked
         DrawMarkerInfo = Me.chkDrawMarkerInfo.Checked
 
@@ -854,7 +854,7 @@ Public Class frmDownloadMap
             Dim m As GPoint = MapType.Projection.FromLatLngToPixel(TopLeftMapLatLong, Zoom)
 
             'Draw routes
-            If (DrawRouters) Then
+            If (DrawRoutes) Then
                 ' Route markers are drawn only when both Draw routes and Draw markers are on.
                 For Each route As GMapRoute In m_UmdProject.Routes.Routes
                     If (route.IsVisible) Then
@@ -1037,13 +1037,13 @@ Public Class frmDownloadMap
         File.WriteAllText(WorldFilePath, sw.ToString())
     End Sub
 
-    Private Function GetTilePath(Patern As String, Path As String, Description As String, MapServer As String, Zoom As Integer, X As Integer, Y As Integer, i As Integer, j As Integer, p As PointLatLng, Area As Integer) As String
+    Private Function GetTilePath(Pattern As String, Path As String, Description As String, MapServer As String, Zoom As Integer, X As Integer, Y As Integer, i As Integer, j As Integer, p As PointLatLng, Area As Integer) As String
         ' Trailing backslashes are trimmed from Path so "{Path}\" does not double them. Area is
         ' padded to two digits, so 3 becomes "03".
-        Return Patern.Replace("{Path}", Path.TrimEnd("\"c)).Replace("{Description}", Description).Replace("{MapServer}", MapServer).Replace("{Zoom}", Zoom).Replace("{X}", X).Replace("{Y}", Y).Replace("{Lat}", p.Lat).Replace("{Lng}", p.Lng).Replace("{i}", i).Replace("{j}", j).Replace("{Area}", Area.ToString("00").Trim())
+        Return Pattern.Replace("{Path}", Path.TrimEnd("\"c)).Replace("{Description}", Description).Replace("{MapServer}", MapServer).Replace("{Zoom}", Zoom).Replace("{X}", X).Replace("{Y}", Y).Replace("{Lat}", p.Lat).Replace("{Lng}", p.Lng).Replace("{i}", i).Replace("{j}", j).Replace("{Area}", Area.ToString("00").Trim())
     End Function
 
-    Private Sub FillTleNamePatterns()
+    Private Sub FillTileNamePatterns()
         With Me.cmbTileName.Properties.Items
 
             .Clear()
