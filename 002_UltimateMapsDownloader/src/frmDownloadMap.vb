@@ -576,7 +576,7 @@ Public Class frmDownloadMap
                         Me.BackgroundWorker1.ReportProgress(CInt((m_CurrentTile / m_TotalTiles) * 100), IIf(m_TotalDownloadErrors = 0, "", "Errors: " + CStr(m_TotalDownloadErrors) & ". ") & f)
 
                         Try
-                            Dim Pt2 As GPoint = Me.GetTilePoint(x, y, pointslist) ' X, Y tile
+                            Dim TileXY As GPoint = Me.GetTilePoint(x, y, pointslist) ' X, Y tile
                             Dim topleft As New PointLatLng(0, 0)
                             Dim bottomright As New PointLatLng(0, 0)
 
@@ -584,13 +584,13 @@ Public Class frmDownloadMap
                             ' (0,0) as its corners in the file name, text row and world file.
                             Try
                                 'Small tile
-                                Dim Pt3 As GPoint = MapType.Projection.FromTileXYToPixel(Pt2)
-                                ' Pt3 is the tile's top-left pixel and Pt4 its bottom-right edge;
+                                Dim TopLeftPixel As GPoint = MapType.Projection.FromTileXYToPixel(TileXY)
+                                ' TopLeftPixel is the tile's top-left pixel and BottomRightPixel its bottom-right edge;
                                 ' with 256-pixel tiles, tile (3,5) spans pixels (768,1280) to
                                 ' (1024,1536).
-                                Dim Pt4 As GPoint = New GPoint(Pt3.X + MapType.Projection.TileSize.Width, Pt3.Y + MapType.Projection.TileSize.Height)
-                                topleft = MapType.Projection.FromPixelToLatLng(Pt3, Zoom)
-                                bottomright = MapType.Projection.FromPixelToLatLng(Pt4, Zoom)
+                                Dim BottomRightPixel As GPoint = New GPoint(TopLeftPixel.X + MapType.Projection.TileSize.Width, TopLeftPixel.Y + MapType.Projection.TileSize.Height)
+                                topleft = MapType.Projection.FromPixelToLatLng(TopLeftPixel, Zoom)
+                                bottomright = MapType.Projection.FromPixelToLatLng(BottomRightPixel, Zoom)
 
                                 'Large image
                                 If (x = 0 And y = 0) Then
@@ -610,14 +610,14 @@ Public Class frmDownloadMap
                                         ' Block corners come from the block's first tile and from
                                         ' the far corner of the whole block, also for partial blocks.
                                         LargerTileTopLeft = topleft
-                                        LargerTileBottomRight = MapType.Projection.FromPixelToLatLng(New GPoint(Pt3.X + LargerTilesMatrixSize * MapType.Projection.TileSize.Width, Pt3.Y + LargerTilesMatrixSize * MapType.Projection.TileSize.Height), Zoom)
+                                        LargerTileBottomRight = MapType.Projection.FromPixelToLatLng(New GPoint(TopLeftPixel.X + LargerTilesMatrixSize * MapType.Projection.TileSize.Width, TopLeftPixel.Y + LargerTilesMatrixSize * MapType.Projection.TileSize.Height), Zoom)
                                     End If
                                 End If
                             Catch
                             End Try
 
                             ' Reverse order of tiles if option is checked
-                            f = GetTilePath(Me.cmbTileName.Text, Me.txtPath.Text, Me.MapDescription, Helpers.GmapMapProvider2UmdMapType(MapType).ToString("G"), Zoom, Pt2.X, Pt2.Y, IIf(ReverseOrderOfXaxis, TileMatrixSize.Width - x - 1, x), IIf(ReverseOrderOfYaxis, TileMatrixSize.Height - y - 1, y), topleft, m_CurrentArea) & "." & Me.SaveImageFormatExtension
+                            f = GetTilePath(Me.cmbTileName.Text, Me.txtPath.Text, Me.MapDescription, Helpers.GmapMapProvider2UmdMapType(MapType).ToString("G"), Zoom, TileXY.X, TileXY.Y, IIf(ReverseOrderOfXaxis, TileMatrixSize.Width - x - 1, x), IIf(ReverseOrderOfYaxis, TileMatrixSize.Height - y - 1, y), topleft, m_CurrentArea) & "." & Me.SaveImageFormatExtension
 
                             ' The tile name reverses indices when the options are set; with Width
                             ' 4, x=0 becomes 3. The path must contain a backslash, otherwise
@@ -645,13 +645,13 @@ Public Class frmDownloadMap
                             strTxt.Append(vbTab)
                             strTxt.Append(y)
                             strTxt.Append(vbTab)
-                            strTxt.Append(Pt2.X)
+                            strTxt.Append(TileXY.X)
                             strTxt.Append(vbTab)
-                            strTxt.Append(Pt2.Y)
+                            strTxt.Append(TileXY.Y)
                             strTxt.Append(vbNewLine)
 
                             Dim ex As Exception = Nothing
-                            Dim bmp As Image = GetTileImage(Pt2, Zoom, MapType, ex)
+                            Dim bmp As Image = GetTileImage(TileXY, Zoom, MapType, ex)
 
                             If Not (ex Is Nothing) Then
                                 m_TotalDownloadErrors += 1
