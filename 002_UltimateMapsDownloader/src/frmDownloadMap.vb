@@ -858,27 +858,27 @@ Public Class frmDownloadMap
                 ' Route markers are drawn only when both Draw routes and Draw markers are on.
                 For Each route As GMapRoute In m_UmdProject.Routes.Routes
                     If (route.IsVisible) Then
-                        Using p1 As New Drawing2D.GraphicsPath()
+                        Using routePath As New Drawing2D.GraphicsPath()
                             For idx As Integer = 0 To route.Points.Count - 1
                                 Dim latPoint = route.Points(idx)
-                                Dim lonPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
-                                lonPoint.Offset(p, p)
-                                lonPoint.Offset(-m.X, -m.Y)
+                                Dim pixelPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
+                                pixelPoint.Offset(p, p)
+                                pixelPoint.Offset(-m.X, -m.Y)
 
-                                Dim li = lonPoint
+                                Dim li = pixelPoint
 
                                 ' The first point adds a zero-length line so that GetLastPoint has
                                 ' a start for the next segment.
                                 If (idx = 0) Then
-                                    p1.AddLine(CType(li.X, Single), CType(li.Y, Single), CType(li.X, Single), CType(li.Y, Single))
+                                    routePath.AddLine(CType(li.X, Single), CType(li.Y, Single), CType(li.X, Single), CType(li.Y, Single))
                                 Else
-                                    Dim lastPoint = p1.GetLastPoint()
-                                    p1.AddLine(lastPoint.X, lastPoint.Y, CType(li.X, Single), CType(li.Y, Single))
+                                    Dim lastPoint = routePath.GetLastPoint()
+                                    routePath.AddLine(lastPoint.X, lastPoint.Y, CType(li.X, Single), CType(li.Y, Single))
                                 End If
                             Next
 
-                            If (p1.PointCount > 0) Then
-                                GraphicsLargeBitmap.DrawPath(route.Stroke, p1)
+                            If (routePath.PointCount > 0) Then
+                                GraphicsLargeBitmap.DrawPath(route.Stroke, routePath)
                             End If
                         End Using
                     End If
@@ -889,16 +889,16 @@ Public Class frmDownloadMap
                     For Each marker As GMapMarker In m_UmdProject.Routes.Markers
                         If (marker.IsVisible) Then
                             Dim latPoint = marker.Position
-                            Dim lonPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
-                            lonPoint.Offset(p, p)
-                            lonPoint.Offset(-m.X, -m.Y)
+                            Dim pixelPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
+                            pixelPoint.Offset(p, p)
+                            pixelPoint.Offset(-m.X, -m.Y)
                             ' The marker's own offset is applied after the move into image
                             ' coordinates.
-                            lonPoint.Offset(marker.Offset.X, marker.Offset.Y)
+                            pixelPoint.Offset(marker.Offset.X, marker.Offset.Y)
 
                             ' OnRender draws at LocalPosition, so it is set to the image position
                             ' before each render.
-                            marker.LocalPosition = New Point(lonPoint.X, lonPoint.Y)
+                            marker.LocalPosition = New Point(pixelPoint.X, pixelPoint.Y)
                             marker.OnRender(GraphicsLargeBitmap)
                         End If
                     Next
@@ -912,12 +912,12 @@ Public Class frmDownloadMap
                 For Each marker As GMapMarker In m_UmdProject.Markers.Markers
                     If (marker.IsVisible) Then
                         Dim latPoint = marker.Position
-                        Dim lonPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
-                        lonPoint.Offset(p, p)
-                        lonPoint.Offset(-m.X, -m.Y)
-                        lonPoint.Offset(marker.Offset.X, marker.Offset.Y)
+                        Dim pixelPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
+                        pixelPoint.Offset(p, p)
+                        pixelPoint.Offset(-m.X, -m.Y)
+                        pixelPoint.Offset(marker.Offset.X, marker.Offset.Y)
 
-                        marker.LocalPosition = New Point(lonPoint.X, lonPoint.Y)
+                        marker.LocalPosition = New Point(pixelPoint.X, pixelPoint.Y)
                         marker.OnRender(GraphicsLargeBitmap)
                     End If
                 Next
