@@ -176,8 +176,8 @@ Public Class UmdProject
                 map.SetAttribute("ApplicationUrl", "http://www.product-site.example/")
                 xdoc.AppendChild(map)
                 Dim position As XmlElement = xdoc.CreateElement("CurrentPosition")
-                position.SetAttribute("Lat", CDbl(GMap1.Position.Lat).ToString(nfi))
-                position.SetAttribute("Lng", CDbl(GMap1.Position.Lng).ToString(nfi))
+                position.SetAttribute("Lat", GMap1.Position.Lat.ToString(nfi))
+                position.SetAttribute("Lng", GMap1.Position.Lng.ToString(nfi))
                 position.SetAttribute("Zoom", CStr(GMap1.Zoom))
                 position.SetAttribute("MapServer", Helpers.GmapMapProvider2UmdMapType(GMap1.MapProvider).ToString("G"))
 
@@ -186,10 +186,10 @@ Public Class UmdProject
                 ' Download area
                 If (IsDownloadAreaSelectd) Then
                     Dim area As XmlElement = xdoc.CreateElement("DownloadArea")
-                    area.SetAttribute("Lat1", CDbl(m_TopLeftMarker.Position.Lat).ToString(nfi))
-                    area.SetAttribute("Lng1", CDbl(m_TopLeftMarker.Position.Lng).ToString(nfi))
-                    area.SetAttribute("Lat2", CDbl(m_BottomRightMarker.Position.Lat).ToString(nfi))
-                    area.SetAttribute("Lng2", CDbl(m_BottomRightMarker.Position.Lng).ToString(nfi))
+                    area.SetAttribute("Lat1", m_TopLeftMarker.Position.Lat.ToString(nfi))
+                    area.SetAttribute("Lng1", m_TopLeftMarker.Position.Lng.ToString(nfi))
+                    area.SetAttribute("Lat2", m_BottomRightMarker.Position.Lat.ToString(nfi))
+                    area.SetAttribute("Lng2", m_BottomRightMarker.Position.Lng.ToString(nfi))
                     map.AppendChild(area)
                 End If
 
@@ -203,8 +203,8 @@ Public Class UmdProject
                         GoTo NextMarker
                     End If
                     Dim marker As XmlElement = xdoc.CreateElement("Marker")
-                    marker.SetAttribute("Lat", CDbl(m_overlayMarkers.Markers(i).Position.Lat).ToString(nfi))
-                    marker.SetAttribute("Lng", CDbl(m_overlayMarkers.Markers(i).Position.Lng).ToString(nfi))
+                    marker.SetAttribute("Lat", m_overlayMarkers.Markers(i).Position.Lat.ToString(nfi))
+                    marker.SetAttribute("Lng", m_overlayMarkers.Markers(i).Position.Lng.ToString(nfi))
                     marker.SetAttribute("Text", m_overlayMarkers.Markers(i).ToolTipText.Replace(vbTab, "&vbTab;"))
                     marker.SetAttribute("Text", m_overlayMarkers.Markers(i).ToolTipText.Replace(vbTab, "&vbTab;"))
                     marker.SetAttribute("TooltipAlwaysVisible", CStr(IIf(m_overlayMarkers.Markers(i).ToolTipMode = MarkerTooltipMode.Always, "True", "False")))
@@ -224,10 +224,10 @@ NextMarker:
                 map.AppendChild(routes)
                 For i = 0 To m_overlayRoutes.Routes.Count - 1
                     Dim route As XmlElement = xdoc.CreateElement("Route")
-                    route.SetAttribute("FromLat", CDbl(CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).From.Value.Lat).ToString(nfi))
-                    route.SetAttribute("FromLng", CDbl(CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).From.Value.Lng).ToString(nfi))
-                    route.SetAttribute("ToLat", CDbl(CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).To.Value.Lat).ToString(nfi))
-                    route.SetAttribute("ToLng", CDbl(CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).To.Value.Lng).ToString(nfi))
+                    route.SetAttribute("FromLat", CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).From.Value.Lat.ToString(nfi))
+                    route.SetAttribute("FromLng", CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).From.Value.Lng.ToString(nfi))
+                    route.SetAttribute("ToLat", CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).To.Value.Lat.ToString(nfi))
+                    route.SetAttribute("ToLng", CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).To.Value.Lng.ToString(nfi))
                     routes.AppendChild(route)
                 Next
 
