@@ -274,10 +274,10 @@ NextMarker:
         If (routes IsNot Nothing) Then
             For i As Integer = 0 To routes.Count - 1
                 Dim rtxml As XmlElement = CType(routes(i), XmlElement)
-                Dim i1 As PointLatLng = New PointLatLng(Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("FromLat"), nfi)), Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("FromLng"), nfi)))
-                Dim i2 As PointLatLng = New PointLatLng(Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("ToLat"), nfi)), Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("ToLng"), nfi)))
+                Dim fromPoint As PointLatLng = New PointLatLng(Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("FromLat"), nfi)), Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("FromLng"), nfi)))
+                Dim toPoint As PointLatLng = New PointLatLng(Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("ToLat"), nfi)), Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("ToLng"), nfi)))
 
-                Dim r As GMap.NET.MapRoute = GMapProviders.GoogleMap.GetRoute(i1, i2, MyAppSettings.RoutesAvoidHighways, MyAppSettings.RoutesWalkingMode, CInt(GMap1.Zoom))
+                Dim r As GMap.NET.MapRoute = GMapProviders.GoogleMap.GetRoute(fromPoint, toPoint, MyAppSettings.RoutesAvoidHighways, MyAppSettings.RoutesWalkingMode, CInt(GMap1.Zoom))
                 If (r IsNot Nothing) Then
                     ' add route
                     Dim route As New UmdRoute(r.Points, r.Name)
@@ -285,7 +285,7 @@ NextMarker:
                     route.IsHitTestVisible = True
                     m_overlayRoutes.Routes.Add(route)
 
-                    Dim start As New PinMarker(i1)
+                    Dim start As New PinMarker(fromPoint)
                     If (i = 0) Then
                         start.PinType = PinMarker.PinTypeEnum.PinRouteStart
                     Else
@@ -295,7 +295,7 @@ NextMarker:
                     start.ToolTipText = GetLocationInfo(start.Position)
                     m_overlayRoutes.Markers.Add(start)
 
-                    Dim [end] As New PinMarker(i2)
+                    Dim [end] As New PinMarker(toPoint)
                     [end].PinType = PinMarker.PinTypeEnum.PinRouteEnd
                     [end].ToolTipMode = MarkerTooltipMode.Never
                     [end].ToolTipText = GetLocationInfo([end].Position) & " (" & r.Distance.ToString("#,##0.00") & " km)"
