@@ -206,7 +206,6 @@ Public Class UmdProject
                     marker.SetAttribute("Lat", m_overlayMarkers.Markers(i).Position.Lat.ToString(nfi))
                     marker.SetAttribute("Lng", m_overlayMarkers.Markers(i).Position.Lng.ToString(nfi))
                     marker.SetAttribute("Text", m_overlayMarkers.Markers(i).ToolTipText.Replace(vbTab, "&vbTab;"))
-                    marker.SetAttribute("Text", m_overlayMarkers.Markers(i).ToolTipText.Replace(vbTab, "&vbTab;"))
                     marker.SetAttribute("TooltipAlwaysVisible", CStr(IIf(m_overlayMarkers.Markers(i).ToolTipMode = MarkerTooltipMode.Always, "True", "False")))
 
                     If TypeOf (m_overlayMarkers.Markers(i)) Is UmdMarker Then
