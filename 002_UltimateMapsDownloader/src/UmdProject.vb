@@ -570,11 +570,9 @@ NextMarker:
                     AddMarker(r.rtept(r.rtept.Count() - 1), Routes)
 
                     Dim route As New UmdRoute(pnts, String.Empty)
-                    If (True) Then
-                        route.Color = Color.DarkMagenta
-                        route.IsHitTestVisible = True
-                        route.Tag = "gpxrte"
-                    End If
+                    route.Color = Color.DarkMagenta
+                    route.IsHitTestVisible = True
+                    route.Tag = "gpxrte"
                     Routes.Routes.Add(route)
                 Next
             End If
