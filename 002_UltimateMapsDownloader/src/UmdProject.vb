@@ -28,7 +28,7 @@ Public Class UmdProject
     Private m_TopLeftMarker As GMapMarker = Nothing
     Private m_BottomRightMarker As GMapMarker = Nothing
     Private m_overlayMarkers As GMapOverlay = Nothing
-    Private m_overlayForsquareMarkers As GMapOverlay = Nothing
+    Private m_overlayFoursquareMarkers As GMapOverlay = Nothing
     Private m_overlayRoutes As GMapOverlay = Nothing
     Private m_overlayPolygons As GMapOverlay = Nothing
     Private m_CurrentMarker As GMapMarker = Nothing
@@ -45,7 +45,7 @@ Public Class UmdProject
     End Property
     Public ReadOnly Property FoursquareMarkers As GMapOverlay
         Get
-            Return m_overlayForsquareMarkers
+            Return m_overlayFoursquareMarkers
         End Get
     End Property
     Public ReadOnly Property Routes As GMapOverlay
@@ -89,9 +89,9 @@ Public Class UmdProject
             GMap1.Overlays.Add(m_overlayMarkers)
         End If
         ' foursquare markers
-        If (m_overlayForsquareMarkers Is Nothing) Then
-            m_overlayForsquareMarkers = New GMapOverlay("ForsquareMarkers")
-            GMap1.Overlays.Add(m_overlayForsquareMarkers)
+        If (m_overlayFoursquareMarkers Is Nothing) Then
+            m_overlayFoursquareMarkers = New GMapOverlay("ForsquareMarkers")
+            GMap1.Overlays.Add(m_overlayFoursquareMarkers)
         End If
 
         ' routes
@@ -102,7 +102,7 @@ Public Class UmdProject
 
         ' clear map
         m_overlayMarkers.Markers.Clear()
-        m_overlayForsquareMarkers.Markers.Clear()
+        m_overlayFoursquareMarkers.Markers.Clear()
         m_overlayRoutes.Routes.Clear()
 
         ' current location
@@ -388,8 +388,8 @@ NextMarker:
             If (v IsNot Nothing) Then
                 p = New PointLatLng(v.location.lat, v.location.lng)
                 Dim found As Boolean = False
-                For j As Integer = 0 To m_overlayForsquareMarkers.Markers.Count - 1
-                    If (m_overlayForsquareMarkers.Markers(j).Position = p) Then
+                For j As Integer = 0 To m_overlayFoursquareMarkers.Markers.Count - 1
+                    If (m_overlayFoursquareMarkers.Markers(j).Position = p) Then
                         found = True
                         Exit For
                     End If
@@ -398,7 +398,7 @@ NextMarker:
                     Continue For
                 End If
                 Dim m As FoursquareMarker = New FoursquareMarker(v)
-                m_overlayForsquareMarkers.Markers.Add(m)
+                m_overlayFoursquareMarkers.Markers.Add(m)
             End If
         Next i
     End Sub
@@ -437,9 +437,9 @@ NextMarker:
                     p = New PointLatLng(tip.venue.location.lat, tip.venue.location.lng)
                     Dim m As FoursquareMarker = Nothing
                     Dim found As Boolean = False
-                    For j As Integer = 0 To m_overlayForsquareMarkers.Markers.Count - 1
-                        If (m_overlayForsquareMarkers.Markers(j).Position = p) Then
-                            m = CType(m_overlayForsquareMarkers.Markers(j), FoursquareMarker)
+                    For j As Integer = 0 To m_overlayFoursquareMarkers.Markers.Count - 1
+                        If (m_overlayFoursquareMarkers.Markers(j).Position = p) Then
+                            m = CType(m_overlayFoursquareMarkers.Markers(j), FoursquareMarker)
                             found = True
                             Exit For
                         End If
@@ -448,7 +448,7 @@ NextMarker:
                         Dim v As Venue = tip.venue
                         m = New FoursquareMarker(v)
                         m.ToolTipText &= vbCrLf & vbCrLf & "Tips:"
-                        m_overlayForsquareMarkers.Markers.Add(m)
+                        m_overlayFoursquareMarkers.Markers.Add(m)
                     End If
                     If (m.ToolTipText.IndexOf(tip.text) < 0) Then
                         m.ToolTipText &= vbCrLf
