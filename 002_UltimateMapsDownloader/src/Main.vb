@@ -38,7 +38,7 @@ End Sub
 ''' <summary>
 ''' UI-thread, AppDomain and unobserved task exceptions all go to the same handler.
 ''' </summary>
-Private Sub OnApplicationThreadExceptin(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
+Private Sub OnApplicationThreadException(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
 	MyAppContext.HandleException(e.Exception)
 End Sub
 
@@ -58,7 +58,7 @@ Private Sub MyUnobservedTaskException(sender As Object, e As UnobservedTaskExcep
 			'Enabling the application event handlers
 			AddHandler Application.Idle, AddressOf OnApplicationIdle
 			AddHandler Application.ApplicationExit, AddressOf OnApplicationExit
-			AddHandler Application.ThreadException, AddressOf OnApplicationThreadExceptin
+			AddHandler Application.ThreadException, AddressOf OnApplicationThreadException
 			AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf OnCurrentDomainUnhandledException
 		AddHandler TaskScheduler.UnobservedTaskException, AddressOf MyUnobservedTaskException
 
