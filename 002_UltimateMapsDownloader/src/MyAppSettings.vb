@@ -326,17 +326,17 @@ Public Class MyAppSettings
         Get
             ' Computed on each read and never written back, so the default follows the current
             ' user's Documents folder until a value is set.
-            Dim Defautvalue As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            Dim DefaultValue As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
             Dim PropertyName As String = System.Reflection.MethodInfo.GetCurrentMethod.Name.Substring(3)
             Dim configvalue As String = GetAppConfig(PropertyName, False)
             If configvalue = "" Or configvalue Is Nothing Then
-                Return Defautvalue
+                Return DefaultValue
             End If
             Try
                 Return configvalue
             Catch
                 If Debugger.IsAttached Then Throw
-                Return Defautvalue
+                Return DefaultValue
             End Try
         End Get
         Set(ByVal value As String)
@@ -907,7 +907,7 @@ Public Class MyAppSettings
         Get
             ' Starts at 1 (bit 0). The stored value replaces it only if it converts, and the
             ' result is kept only if it overlaps EnabledMapServers.
-            Dim Defautvalue As Integer = 1
+            Dim DefaultValue As Integer = 1
             Dim PropertyName As String = System.Reflection.MethodInfo.GetCurrentMethod.Name.Substring(3)
             Dim configvalue As String = GetAppConfig(PropertyName, False)
             If configvalue = "" Or configvalue Is Nothing Then
@@ -916,7 +916,7 @@ Public Class MyAppSettings
                     ' Implicit String-to-Integer conversion. Unlike Integer.Parse, it also accepts
                     ' text such as "4.0" and rounds it. Non-numeric text throws and leaves the
                     ' value at 1.
-                    Defautvalue = configvalue
+                    DefaultValue = configvalue
                 Catch
                     If Debugger.IsAttached Then Throw
                 End Try
@@ -925,19 +925,19 @@ Public Class MyAppSettings
             ' enabled bit. The And is done as Int64 because EnabledMapServers is Int64. A stored
             ' value with several bits passes if any one of them is enabled, and it is returned
             ' unchanged.
-            If (Defautvalue And EnabledMapServers) = 0 Then
-                Defautvalue = 1
+            If (DefaultValue And EnabledMapServers) = 0 Then
+                DefaultValue = 1
                 Dim Enabled As Integer = EnabledMapServers
                 ' Moves a single bit left once for each trailing zero bit of EnabledMapServers.
                 ' Example: Enabled = 12 (binary 1100) gives 2, then 4, and stops with Enabled = 3,
                 ' returning 4. With the default mask 268435487, bit 0 is set, so the result is 1.
                 ' A mask of 0 has no enabled bit and leaves 1.
                 While Enabled <> 0 AndAlso (Enabled Mod 2) = 0
-                    Defautvalue = Defautvalue << 1
+                    DefaultValue = DefaultValue << 1
                     Enabled = Enabled >> 1
                 End While
             End If
-            Return Defautvalue
+            Return DefaultValue
         End Get
         Set(ByVal value As Enums.MapTypeFlag)
             Dim PropertyName As String = System.Reflection.MethodInfo.GetCurrentMethod.Name.Substring(3)
@@ -955,17 +955,17 @@ Public Class MyAppSettings
         Get
             ' The default ends with a directory separator. A value read from the file is returned
             ' exactly as stored, with or without one.
-            Dim Defautvalue As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & IO.Path.DirectorySeparatorChar & "UltimateMapsDownloader\Cache" & IO.Path.DirectorySeparatorChar
+            Dim DefaultValue As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & IO.Path.DirectorySeparatorChar & "UltimateMapsDownloader\Cache" & IO.Path.DirectorySeparatorChar
             Dim PropertyName As String = System.Reflection.MethodInfo.GetCurrentMethod.Name.Substring(3)
             Dim configvalue As String = GetAppConfig(PropertyName, False)
             If configvalue = "" Or configvalue Is Nothing Then
-                Return Defautvalue
+                Return DefaultValue
             End If
             Try
                 Return configvalue
             Catch
                 If Debugger.IsAttached Then Throw
-                Return Defautvalue
+                Return DefaultValue
             End Try
         End Get
         Set(ByVal value As String)
