@@ -47,7 +47,7 @@ Public Class ucFlagsDx
         dt.Columns.Add("Description", GetType(String))
         dt.Columns.Add("Value", GetType(Integer))
 
-        Dim str As String
+        Dim description As String
         Dim checkedIndex As New ArrayList
         Dim Val As Integer
         Dim index As Integer = 0
@@ -57,9 +57,9 @@ Public Class ucFlagsDx
             If (OnlyTheseFlags <> 0) AndAlso ((val And OnlyTheseFlags) = 0) Then Continue For
             ' When Localize is True the raw member name is shown, otherwise its description text.
             If Me.m_Localize Then
-                str = System.Enum.GetName(Me.m_typeEnum, val)
+                description = System.Enum.GetName(Me.m_typeEnum, val)
             Else
-                str = EnumDescriptionAttribute.GetEnumDescription(Me.m_typeEnum, val)
+                description = EnumDescriptionAttribute.GetEnumDescription(Me.m_typeEnum, val)
             End If
 
 
@@ -67,7 +67,7 @@ Public Class ucFlagsDx
             With dtr
                 .Item("Check") = Not (Val And Me.m_Value) = 0
 
-                .Item("Description") = str
+                .Item("Description") = description
                 .Item("Value") = val
                 dt.Rows.Add(dtr)
             End With
