@@ -28,7 +28,7 @@ Public Class UmdProject
     Private m_TopLeftMarker As GMapMarker = Nothing
     Private m_BottomRightMarker As GMapMarker = Nothing
     Private m_overlayMarkers As GMapOverlay = Nothing
-    Private m_overlayForsquareMarkers As GMapOverlay = Nothing
+    Private m_overlayFoursquareMarkers As GMapOverlay = Nothing
     Private m_overlayRoutes As GMapOverlay = Nothing
     Private m_overlayPolygons As GMapOverlay = Nothing
     Private m_CurrentMarker As GMapMarker = Nothing
@@ -45,7 +45,7 @@ Public Class UmdProject
     End Property
     Public ReadOnly Property FoursquareMarkers As GMapOverlay
         Get
-            Return m_overlayForsquareMarkers
+            Return m_overlayFoursquareMarkers
         End Get
     End Property
     Public ReadOnly Property Routes As GMapOverlay
@@ -89,9 +89,9 @@ Public Class UmdProject
             GMap1.Overlays.Add(m_overlayMarkers)
         End If
         ' foursquare markers
-        If (m_overlayForsquareMarkers Is Nothing) Then
-            m_overlayForsquareMarkers = New GMapOverlay("ForsquareMarkers")
-            GMap1.Overlays.Add(m_overlayForsquareMarkers)
+        If (m_overlayFoursquareMarkers Is Nothing) Then
+            m_overlayFoursquareMarkers = New GMapOverlay("ForsquareMarkers")
+            GMap1.Overlays.Add(m_overlayFoursquareMarkers)
         End If
 
         ' routes
@@ -102,7 +102,7 @@ Public Class UmdProject
 
         ' clear map
         m_overlayMarkers.Markers.Clear()
-        m_overlayForsquareMarkers.Markers.Clear()
+        m_overlayFoursquareMarkers.Markers.Clear()
         m_overlayRoutes.Routes.Clear()
 
         ' current location
@@ -176,8 +176,8 @@ Public Class UmdProject
                 map.SetAttribute("ApplicationUrl", "http://www.product-site.example/")
                 xdoc.AppendChild(map)
                 Dim position As XmlElement = xdoc.CreateElement("CurrentPosition")
-                position.SetAttribute("Lat", CDbl(GMap1.Position.Lat).ToString(nfi))
-                position.SetAttribute("Lng", CDbl(GMap1.Position.Lng).ToString(nfi))
+                position.SetAttribute("Lat", GMap1.Position.Lat.ToString(nfi))
+                position.SetAttribute("Lng", GMap1.Position.Lng.ToString(nfi))
                 position.SetAttribute("Zoom", CStr(GMap1.Zoom))
                 position.SetAttribute("MapServer", Helpers.GmapMapProvider2UmdMapType(GMap1.MapProvider).ToString("G"))
 
@@ -186,10 +186,10 @@ Public Class UmdProject
                 ' Download area
                 If (IsDownloadAreaSelectd) Then
                     Dim area As XmlElement = xdoc.CreateElement("DownloadArea")
-                    area.SetAttribute("Lat1", CDbl(m_TopLeftMarker.Position.Lat).ToString(nfi))
-                    area.SetAttribute("Lng1", CDbl(m_TopLeftMarker.Position.Lng).ToString(nfi))
-                    area.SetAttribute("Lat2", CDbl(m_BottomRightMarker.Position.Lat).ToString(nfi))
-                    area.SetAttribute("Lng2", CDbl(m_BottomRightMarker.Position.Lng).ToString(nfi))
+                    area.SetAttribute("Lat1", m_TopLeftMarker.Position.Lat.ToString(nfi))
+                    area.SetAttribute("Lng1", m_TopLeftMarker.Position.Lng.ToString(nfi))
+                    area.SetAttribute("Lat2", m_BottomRightMarker.Position.Lat.ToString(nfi))
+                    area.SetAttribute("Lng2", m_BottomRightMarker.Position.Lng.ToString(nfi))
                     map.AppendChild(area)
                 End If
 
@@ -203,9 +203,8 @@ Public Class UmdProject
                         GoTo NextMarker
                     End If
                     Dim marker As XmlElement = xdoc.CreateElement("Marker")
-                    marker.SetAttribute("Lat", CDbl(m_overlayMarkers.Markers(i).Position.Lat).ToString(nfi))
-                    marker.SetAttribute("Lng", CDbl(m_overlayMarkers.Markers(i).Position.Lng).ToString(nfi))
-                    marker.SetAttribute("Text", m_overlayMarkers.Markers(i).ToolTipText.Replace(vbTab, "&vbTab;"))
+                    marker.SetAttribute("Lat", m_overlayMarkers.Markers(i).Position.Lat.ToString(nfi))
+                    marker.SetAttribute("Lng", m_overlayMarkers.Markers(i).Position.Lng.ToString(nfi))
                     marker.SetAttribute("Text", m_overlayMarkers.Markers(i).ToolTipText.Replace(vbTab, "&vbTab;"))
                     marker.SetAttribute("TooltipAlwaysVisible", CStr(IIf(m_overlayMarkers.Markers(i).ToolTipMode = MarkerTooltipMode.Always, "True", "False")))
 
@@ -224,10 +223,10 @@ NextMarker:
                 map.AppendChild(routes)
                 For i = 0 To m_overlayRoutes.Routes.Count - 1
                     Dim route As XmlElement = xdoc.CreateElement("Route")
-                    route.SetAttribute("FromLat", CDbl(CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).From.Value.Lat).ToString(nfi))
-                    route.SetAttribute("FromLng", CDbl(CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).From.Value.Lng).ToString(nfi))
-                    route.SetAttribute("ToLat", CDbl(CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).To.Value.Lat).ToString(nfi))
-                    route.SetAttribute("ToLng", CDbl(CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).To.Value.Lng).ToString(nfi))
+                    route.SetAttribute("FromLat", CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).From.Value.Lat.ToString(nfi))
+                    route.SetAttribute("FromLng", CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).From.Value.Lng.ToString(nfi))
+                    route.SetAttribute("ToLat", CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).To.Value.Lat.ToString(nfi))
+                    route.SetAttribute("ToLng", CType(m_overlayRoutes.Routes(i), GMap.NET.MapRoute).To.Value.Lng.ToString(nfi))
                     routes.AppendChild(route)
                 Next
 
@@ -274,10 +273,10 @@ NextMarker:
         If (routes IsNot Nothing) Then
             For i As Integer = 0 To routes.Count - 1
                 Dim rtxml As XmlElement = CType(routes(i), XmlElement)
-                Dim i1 As PointLatLng = New PointLatLng(Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("FromLat"), nfi)), Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("FromLng"), nfi)))
-                Dim i2 As PointLatLng = New PointLatLng(Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("ToLat"), nfi)), Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("ToLng"), nfi)))
+                Dim fromPoint As PointLatLng = New PointLatLng(Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("FromLat"), nfi)), Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("FromLng"), nfi)))
+                Dim toPoint As PointLatLng = New PointLatLng(Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("ToLat"), nfi)), Convert.ToDouble(Decimal.Parse(rtxml.GetAttribute("ToLng"), nfi)))
 
-                Dim r As GMap.NET.MapRoute = GMapProviders.GoogleMap.GetRoute(i1, i2, MyAppSettings.RoutesAvoidHighways, MyAppSettings.RoutesWalkingMode, CInt(GMap1.Zoom))
+                Dim r As GMap.NET.MapRoute = GMapProviders.GoogleMap.GetRoute(fromPoint, toPoint, MyAppSettings.RoutesAvoidHighways, MyAppSettings.RoutesWalkingMode, CInt(GMap1.Zoom))
                 If (r IsNot Nothing) Then
                     ' add route
                     Dim route As New UmdRoute(r.Points, r.Name)
@@ -285,7 +284,7 @@ NextMarker:
                     route.IsHitTestVisible = True
                     m_overlayRoutes.Routes.Add(route)
 
-                    Dim start As New PinMarker(i1)
+                    Dim start As New PinMarker(fromPoint)
                     If (i = 0) Then
                         start.PinType = PinMarker.PinTypeEnum.PinRouteStart
                     Else
@@ -295,7 +294,7 @@ NextMarker:
                     start.ToolTipText = GetLocationInfo(start.Position)
                     m_overlayRoutes.Markers.Add(start)
 
-                    Dim [end] As New PinMarker(i2)
+                    Dim [end] As New PinMarker(toPoint)
                     [end].PinType = PinMarker.PinTypeEnum.PinRouteEnd
                     [end].ToolTipMode = MarkerTooltipMode.Never
                     [end].ToolTipText = GetLocationInfo([end].Position) & " (" & r.Distance.ToString("#,##0.00") & " km)"
@@ -389,8 +388,8 @@ NextMarker:
             If (v IsNot Nothing) Then
                 p = New PointLatLng(v.location.lat, v.location.lng)
                 Dim found As Boolean = False
-                For j As Integer = 0 To m_overlayForsquareMarkers.Markers.Count - 1
-                    If (m_overlayForsquareMarkers.Markers(j).Position = p) Then
+                For j As Integer = 0 To m_overlayFoursquareMarkers.Markers.Count - 1
+                    If (m_overlayFoursquareMarkers.Markers(j).Position = p) Then
                         found = True
                         Exit For
                     End If
@@ -399,7 +398,7 @@ NextMarker:
                     Continue For
                 End If
                 Dim m As FoursquareMarker = New FoursquareMarker(v)
-                m_overlayForsquareMarkers.Markers.Add(m)
+                m_overlayFoursquareMarkers.Markers.Add(m)
             End If
         Next i
     End Sub
@@ -438,9 +437,9 @@ NextMarker:
                     p = New PointLatLng(tip.venue.location.lat, tip.venue.location.lng)
                     Dim m As FoursquareMarker = Nothing
                     Dim found As Boolean = False
-                    For j As Integer = 0 To m_overlayForsquareMarkers.Markers.Count - 1
-                        If (m_overlayForsquareMarkers.Markers(j).Position = p) Then
-                            m = CType(m_overlayForsquareMarkers.Markers(j), FoursquareMarker)
+                    For j As Integer = 0 To m_overlayFoursquareMarkers.Markers.Count - 1
+                        If (m_overlayFoursquareMarkers.Markers(j).Position = p) Then
+                            m = CType(m_overlayFoursquareMarkers.Markers(j), FoursquareMarker)
                             found = True
                             Exit For
                         End If
@@ -449,7 +448,7 @@ NextMarker:
                         Dim v As Venue = tip.venue
                         m = New FoursquareMarker(v)
                         m.ToolTipText &= vbCrLf & vbCrLf & "Tips:"
-                        m_overlayForsquareMarkers.Markers.Add(m)
+                        m_overlayFoursquareMarkers.Markers.Add(m)
                     End If
                     If (m.ToolTipText.IndexOf(tip.text) < 0) Then
                         m.ToolTipText &= vbCrLf
@@ -571,11 +570,9 @@ NextMarker:
                     AddMarker(r.rtept(r.rtept.Count() - 1), Routes)
 
                     Dim route As New UmdRoute(pnts, String.Empty)
-                    If (True) Then
-                        route.Color = Color.DarkMagenta
-                        route.IsHitTestVisible = True
-                        route.Tag = "gpxrte"
-                    End If
+                    route.Color = Color.DarkMagenta
+                    route.IsHitTestVisible = True
+                    route.Tag = "gpxrte"
                     Routes.Routes.Add(route)
                 Next
             End If

@@ -9,7 +9,7 @@ Imports System.Text
 Public Class frmDownloadMap
     Private Const c_Language As String = "en"
     Private c_maxServers As Integer = 28
-    Private m_ImageFormat1 As System.Drawing.Imaging.ImageFormat = System.Drawing.Imaging.ImageFormat.Jpeg
+    Private m_ImageFormat As System.Drawing.Imaging.ImageFormat = System.Drawing.Imaging.ImageFormat.Jpeg
     Private m_TotalTiles As Integer = 0
     Private m_TotalDownloadErrors As Integer = 0
     Private m_CurrentTile As Integer = 0
@@ -23,8 +23,8 @@ Public Class frmDownloadMap
         Get
             ' The worker reads the format while saving, and it stays fixed for a run because it is
             ' only set before RunWorkerAsync.
-            SyncLock m_ImageFormat1
-                Return m_ImageFormat1
+            SyncLock m_ImageFormat
+                Return m_ImageFormat
             End SyncLock
         End Get
     End Property
@@ -33,7 +33,7 @@ Public Class frmDownloadMap
         Get
             ' Standard formats give names like "Jpeg" or "Tiff"; this yields "jpg", "Png", "gif",
             ' "bmp" or "tiff".
-            Dim ext As String = m_ImageFormat1.ToString.ToLower
+            Dim ext As String = m_ImageFormat.ToString.ToLower
 
             If (ext = "jpeg") Then
                 ext = "jpg"
@@ -157,7 +157,7 @@ Public Class frmDownloadMap
             Me.nmbLargerTileSize.Value = MyAppSettings.nmbLargerTileSize
             Me.lblSelectedPolygons.Text = "Number of areas: " & Me.SelectedPolygons.Count
 
-            Me.FillTleNamePatterns()
+            Me.FillTileNamePatterns()
         Catch ex As Exception
             MyAppContext.HandleException(ex)
         End Try
@@ -204,19 +204,19 @@ Public Class frmDownloadMap
                     MyAppForms.MainForm.CloseWaitForm()
                 End Try
 
-                ' The format is fixed here, before the worker starts, and m_ImageFormat1 is not
+                ' The format is fixed here, before the worker starts, and m_ImageFormat is not
                 ' assigned anywhere else.
                 Select Case CType(Me.ddlImageFormat.EditValue, Enums.ImageTypes)
                     Case Enums.ImageTypes.JPG
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Jpeg
+                        Me.m_ImageFormat = Imaging.ImageFormat.Jpeg
                     Case Enums.ImageTypes.PNG
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Png
+                        Me.m_ImageFormat = Imaging.ImageFormat.Png
                     Case Enums.ImageTypes.GIF
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Gif
+                        Me.m_ImageFormat = Imaging.ImageFormat.Gif
                     Case Enums.ImageTypes.BMP
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Bmp
+                        Me.m_ImageFormat = Imaging.ImageFormat.Bmp
                     Case Enums.ImageTypes.TIFF
-                        Me.m_ImageFormat1 = Imaging.ImageFormat.Tiff
+                        Me.m_ImageFormat = Imaging.ImageFormat.Tiff
                     Case Else
                         Throw New Exception("Unknown image format")
                 End Select
@@ -471,7 +471,7 @@ Public Class frmDownloadMap
         Dim JustCacheTiles As Boolean = False
         Dim ReverseOrderOfXaxis As Boolean = False
         Dim ReverseOrderOfYaxis As Boolean = False
-        Dim DrawRouters As Boolean = False
+        Dim DrawRoutes As Boolean = False
         Dim DrawMarkers As Boolean = False
         Dim DrawMarkerInfo As Boolean = False
 
@@ -480,7 +480,7 @@ Public Class frmDownloadMap
         JustCacheTiles = Me.chkJustCacheTilesForOfflineUse.Checked
         ReverseOrderOfXaxis = Me.chkReverseOrderXaxis.Checked
         ReverseOrderOfYaxis = Me.chkReverseOrderYaxis.Checked
-        DrawRouters = Me.chkDrawRoutes.Checked
+        DrawRoutes = Me.chkDrawRoutes.Checked
         DrawMarkers = Me.chkDrawMarkers.Checked
         DrawMarkerInfo = Me.chkDrawMarkerInfo.Checked
 
@@ -576,7 +576,7 @@ Public Class frmDownloadMap
                         Me.BackgroundWorker1.ReportProgress(CInt((m_CurrentTile / m_TotalTiles) * 100), IIf(m_TotalDownloadErrors = 0, "", "Errors: " + CStr(m_TotalDownloadErrors) & ". ") & f)
 
                         Try
-                            Dim Pt2 As GPoint = Me.GetTilePoint(x, y, pointslist) ' X, Y tile
+                            Dim TileXY As GPoint = Me.GetTilePoint(x, y, pointslist) ' X, Y tile
                             Dim topleft As New PointLatLng(0, 0)
                             Dim bottomright As New PointLatLng(0, 0)
 
@@ -584,13 +584,13 @@ Public Class frmDownloadMap
                             ' (0,0) as its corners in the file name, text row and world file.
                             Try
                                 'Small tile
-                                Dim Pt3 As GPoint = MapType.Projection.FromTileXYToPixel(Pt2)
-                                ' Pt3 is the tile's top-left pixel and Pt4 its bottom-right edge;
+                                Dim TopLeftPixel As GPoint = MapType.Projection.FromTileXYToPixel(TileXY)
+                                ' TopLeftPixel is the tile's top-left pixel and BottomRightPixel its bottom-right edge;
                                 ' with 256-pixel tiles, tile (3,5) spans pixels (768,1280) to
                                 ' (1024,1536).
-                                Dim Pt4 As GPoint = New GPoint(Pt3.X + MapType.Projection.TileSize.Width, Pt3.Y + MapType.Projection.TileSize.Height)
-                                topleft = MapType.Projection.FromPixelToLatLng(Pt3, Zoom)
-                                bottomright = MapType.Projection.FromPixelToLatLng(Pt4, Zoom)
+                                Dim BottomRightPixel As GPoint = New GPoint(TopLeftPixel.X + MapType.Projection.TileSize.Width, TopLeftPixel.Y + MapType.Projection.TileSize.Height)
+                                topleft = MapType.Projection.FromPixelToLatLng(TopLeftPixel, Zoom)
+                                bottomright = MapType.Projection.FromPixelToLatLng(BottomRightPixel, Zoom)
 
                                 'Large image
                                 If (x = 0 And y = 0) Then
@@ -610,14 +610,14 @@ Public Class frmDownloadMap
                                         ' Block corners come from the block's first tile and from
                                         ' the far corner of the whole block, also for partial blocks.
                                         LargerTileTopLeft = topleft
-                                        LargerTileBottomRight = MapType.Projection.FromPixelToLatLng(New GPoint(Pt3.X + LargerTilesMatrixSize * MapType.Projection.TileSize.Width, Pt3.Y + LargerTilesMatrixSize * MapType.Projection.TileSize.Height), Zoom)
+                                        LargerTileBottomRight = MapType.Projection.FromPixelToLatLng(New GPoint(TopLeftPixel.X + LargerTilesMatrixSize * MapType.Projection.TileSize.Width, TopLeftPixel.Y + LargerTilesMatrixSize * MapType.Projection.TileSize.Height), Zoom)
                                     End If
                                 End If
                             Catch
                             End Try
 
                             ' Reverse order of tiles if option is checked
-                            f = GetTilePath(Me.cmbTileName.Text, Me.txtPath.Text, Me.MapDescription, Helpers.GmapMapProvider2UmdMapType(MapType).ToString("G"), Zoom, Pt2.X, Pt2.Y, IIf(ReverseOrderOfXaxis, TileMatrixSize.Width - x - 1, x), IIf(ReverseOrderOfYaxis, TileMatrixSize.Height - y - 1, y), topleft, m_CurrentArea) & "." & Me.SaveImageFormatExtension
+                            f = GetTilePath(Me.cmbTileName.Text, Me.txtPath.Text, Me.MapDescription, Helpers.GmapMapProvider2UmdMapType(MapType).ToString("G"), Zoom, TileXY.X, TileXY.Y, IIf(ReverseOrderOfXaxis, TileMatrixSize.Width - x - 1, x), IIf(ReverseOrderOfYaxis, TileMatrixSize.Height - y - 1, y), topleft, m_CurrentArea) & "." & Me.SaveImageFormatExtension
 
                             ' The tile name reverses indices when the options are set; with Width
                             ' 4, x=0 becomes 3. The path must contain a backslash, otherwise
@@ -645,13 +645,13 @@ Public Class frmDownloadMap
                             strTxt.Append(vbTab)
                             strTxt.Append(y)
                             strTxt.Append(vbTab)
-                            strTxt.Append(Pt2.X)
+                            strTxt.Append(TileXY.X)
                             strTxt.Append(vbTab)
-                            strTxt.Append(Pt2.Y)
+                            strTxt.Append(TileXY.Y)
                             strTxt.Append(vbNewLine)
 
                             Dim ex As Exception = Nothing
-                            Dim bmp As Image = GetTileImage(Pt2, Zoom, MapType, ex)
+                            Dim bmp As Image = GetTileImage(TileXY, Zoom, MapType, ex)
 
                             If Not (ex Is Nothing) Then
                                 m_TotalDownloadErrors += 1
@@ -854,31 +854,31 @@ Public Class frmDownloadMap
             Dim m As GPoint = MapType.Projection.FromLatLngToPixel(TopLeftMapLatLong, Zoom)
 
             'Draw routes
-            If (DrawRouters) Then
+            If (DrawRoutes) Then
                 ' Route markers are drawn only when both Draw routes and Draw markers are on.
                 For Each route As GMapRoute In m_UmdProject.Routes.Routes
                     If (route.IsVisible) Then
-                        Using p1 As New Drawing2D.GraphicsPath()
+                        Using routePath As New Drawing2D.GraphicsPath()
                             For idx As Integer = 0 To route.Points.Count - 1
                                 Dim latPoint = route.Points(idx)
-                                Dim lonPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
-                                lonPoint.Offset(p, p)
-                                lonPoint.Offset(-m.X, -m.Y)
+                                Dim pixelPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
+                                pixelPoint.Offset(p, p)
+                                pixelPoint.Offset(-m.X, -m.Y)
 
-                                Dim li = lonPoint
+                                Dim li = pixelPoint
 
                                 ' The first point adds a zero-length line so that GetLastPoint has
                                 ' a start for the next segment.
                                 If (idx = 0) Then
-                                    p1.AddLine(CType(li.X, Single), CType(li.Y, Single), CType(li.X, Single), CType(li.Y, Single))
+                                    routePath.AddLine(CType(li.X, Single), CType(li.Y, Single), CType(li.X, Single), CType(li.Y, Single))
                                 Else
-                                    Dim lastPoint = p1.GetLastPoint()
-                                    p1.AddLine(lastPoint.X, lastPoint.Y, CType(li.X, Single), CType(li.Y, Single))
+                                    Dim lastPoint = routePath.GetLastPoint()
+                                    routePath.AddLine(lastPoint.X, lastPoint.Y, CType(li.X, Single), CType(li.Y, Single))
                                 End If
                             Next
 
-                            If (p1.PointCount > 0) Then
-                                GraphicsLargeBitmap.DrawPath(route.Stroke, p1)
+                            If (routePath.PointCount > 0) Then
+                                GraphicsLargeBitmap.DrawPath(route.Stroke, routePath)
                             End If
                         End Using
                     End If
@@ -889,16 +889,16 @@ Public Class frmDownloadMap
                     For Each marker As GMapMarker In m_UmdProject.Routes.Markers
                         If (marker.IsVisible) Then
                             Dim latPoint = marker.Position
-                            Dim lonPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
-                            lonPoint.Offset(p, p)
-                            lonPoint.Offset(-m.X, -m.Y)
+                            Dim pixelPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
+                            pixelPoint.Offset(p, p)
+                            pixelPoint.Offset(-m.X, -m.Y)
                             ' The marker's own offset is applied after the move into image
                             ' coordinates.
-                            lonPoint.Offset(marker.Offset.X, marker.Offset.Y)
+                            pixelPoint.Offset(marker.Offset.X, marker.Offset.Y)
 
                             ' OnRender draws at LocalPosition, so it is set to the image position
                             ' before each render.
-                            marker.LocalPosition = New Point(lonPoint.X, lonPoint.Y)
+                            marker.LocalPosition = New Point(pixelPoint.X, pixelPoint.Y)
                             marker.OnRender(GraphicsLargeBitmap)
                         End If
                     Next
@@ -912,12 +912,12 @@ Public Class frmDownloadMap
                 For Each marker As GMapMarker In m_UmdProject.Markers.Markers
                     If (marker.IsVisible) Then
                         Dim latPoint = marker.Position
-                        Dim lonPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
-                        lonPoint.Offset(p, p)
-                        lonPoint.Offset(-m.X, -m.Y)
-                        lonPoint.Offset(marker.Offset.X, marker.Offset.Y)
+                        Dim pixelPoint = MapType.Projection.FromLatLngToPixel(latPoint.Lat, latPoint.Lng, Zoom)
+                        pixelPoint.Offset(p, p)
+                        pixelPoint.Offset(-m.X, -m.Y)
+                        pixelPoint.Offset(marker.Offset.X, marker.Offset.Y)
 
-                        marker.LocalPosition = New Point(lonPoint.X, lonPoint.Y)
+                        marker.LocalPosition = New Point(pixelPoint.X, pixelPoint.Y)
                         marker.OnRender(GraphicsLargeBitmap)
                     End If
                 Next
@@ -1037,13 +1037,13 @@ Public Class frmDownloadMap
         File.WriteAllText(WorldFilePath, sw.ToString())
     End Sub
 
-    Private Function GetTilePath(Patern As String, Path As String, Description As String, MapServer As String, Zoom As Integer, X As Integer, Y As Integer, i As Integer, j As Integer, p As PointLatLng, Area As Integer) As String
+    Private Function GetTilePath(Pattern As String, Path As String, Description As String, MapServer As String, Zoom As Integer, X As Integer, Y As Integer, i As Integer, j As Integer, p As PointLatLng, Area As Integer) As String
         ' Trailing backslashes are trimmed from Path so "{Path}\" does not double them. Area is
         ' padded to two digits, so 3 becomes "03".
-        Return Patern.Replace("{Path}", Path.TrimEnd("\"c)).Replace("{Description}", Description).Replace("{MapServer}", MapServer).Replace("{Zoom}", Zoom).Replace("{X}", X).Replace("{Y}", Y).Replace("{Lat}", p.Lat).Replace("{Lng}", p.Lng).Replace("{i}", i).Replace("{j}", j).Replace("{Area}", Area.ToString("00").Trim())
+        Return Pattern.Replace("{Path}", Path.TrimEnd("\"c)).Replace("{Description}", Description).Replace("{MapServer}", MapServer).Replace("{Zoom}", Zoom).Replace("{X}", X).Replace("{Y}", Y).Replace("{Lat}", p.Lat).Replace("{Lng}", p.Lng).Replace("{i}", i).Replace("{j}", j).Replace("{Area}", Area.ToString("00").Trim())
     End Function
 
-    Private Sub FillTleNamePatterns()
+    Private Sub FillTileNamePatterns()
         With Me.cmbTileName.Properties.Items
 
             .Clear()
