@@ -153,8 +153,8 @@ Public Class UmdMarker
 			Me.m_Category = value
 			' Reads m_Images directly, so the icons must already be loaded. A known category
 			' switches to 48x48 centred with offset (-24,-24), and an unknown one keeps 32x32
-			' at (-20,-30). "Start" and "End" are known by their flag images, as in IconImage.
-			If m_Images.Images.ContainsKey(If(value = "Start" OrElse value = "End", "9. Flags 4#" & value, value)) Then
+			' at (-20,-30). "Start" and "End" are known by their flag images.
+			If m_Images.Images.ContainsKey(FullCategoryName(value)) Then
 				Me.Size = New Size(48, 48)
 				Me.Offset = New Point(CInt((0 - Me.Size.Width) / 2), CInt((0 - Me.Size.Height) / 2))
 			End If
@@ -190,22 +190,23 @@ Public Class UmdMarker
 
 	Public ReadOnly Property IconImage() As Bitmap
 		Get
-			Dim fullCategoryName As String = Me.m_Category
-			' "Start" and "End" are short names for the flag images in the "9. Flags 4"
-			' subfolder.
-			If Me.m_Category = "Start" Then
-				fullCategoryName = "9. Flags 4#Start"
-			ElseIf Me.m_Category = "End" Then
-				fullCategoryName = "9. Flags 4#End"
-			End If
 			' Taken from the 48 px list, which stores every image resized to 48x48.
-			Dim img = m_Images48.Images(fullCategoryName)
+			Dim img = m_Images48.Images(FullCategoryName(Me.m_Category))
 			If img Is Nothing Then
 				img = My.Resources.NeedleLeftYellow_2
 			End If
 			Return img
 		End Get
 	End Property
+
+	''' <summary>
+	''' The image key of a category: "Start" and "End" are short names for the flag images in the
+	''' "9. Flags 4" subfolder.
+	''' </summary>
+	Private Shared Function FullCategoryName(category As String) As String
+		If category = "Start" OrElse category = "End" Then Return "9. Flags 4#" & category
+		Return category
+	End Function
 
 	Public Property CanDragMarker() As Boolean
 		Get
