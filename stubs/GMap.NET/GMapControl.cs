@@ -61,6 +61,7 @@ namespace GMap.NET.WindowsForms
 
         static GMapControl()
         {
+            Inverse.SetColorMatrix(new ColorMatrix(new[] { new[] { -1f, 0, 0, 0, 0 }, new[] { 0, -1f, 0, 0, 0 }, new[] { 0, 0, -1f, 0, 0 }, new[] { 0, 0, 0, 1f, 0 }, new[] { 1f, 1f, 1f, 0, 1f } }));
             for (int i = 0; i < 4; i++)
                 new Thread(() => { foreach (var a in Work.GetConsumingEnumerable()) a(); }) { IsBackground = true, Name = "GMap tile loader" }.Start();
         }
@@ -94,6 +95,9 @@ namespace GMap.NET.WindowsForms
         /// <summary>Tiles drawn with inverted colours.</summary>
         public bool NegativeMode { get => negative; set { negative = value; Invalidate(); } }
         bool negative;
+        static readonly Font TileFont = new Font(FontFamily.GenericSansSerif, 7f), ScaleFont = new Font(FontFamily.GenericSansSerif, 8f);
+        static readonly Pen ScalePen = new Pen(Color.Black, 2);
+        static readonly ImageAttributes Inverse = new ImageAttributes();
 
         public bool IsMouseOverMarker => overMarker != null;
         public bool IsMouseOverRoute => overRoute != null;
@@ -161,7 +165,11 @@ namespace GMap.NET.WindowsForms
 
         GPoint Origin => new GPoint(center.X - Width / 2, center.Y - Height / 2);
 
-        public PointLatLng FromLocalToLatLng(int x, int y) => Proj.FromPixelToLatLng(center.X - Width / 2 + x, center.Y - Height / 2 + y, zoom);
+        public PointLatLng FromLocalToLatLng(int x, int y)
+        {
+            var o = Origin;
+            return Proj.FromPixelToLatLng(o.X + x, o.Y + y, zoom);
+        }
 
         public GPoint FromLatLngToLocal(PointLatLng point)
         {
@@ -325,39 +333,31 @@ namespace GMap.NET.WindowsForms
         {
             var visible = VisibleTiles().ToList();
             var mode = GMaps.Instance.Mode;
-            ImageAttributes inverse = null;
-            if (negative)
+            foreach (var t in visible)
             {
-                inverse = new ImageAttributes();
-                inverse.SetColorMatrix(new ColorMatrix(new[] { new[] { -1f, 0, 0, 0, 0 }, new[] { 0, -1f, 0, 0, 0 }, new[] { 0, 0, -1f, 0, 0 }, new[] { 0, 0, 0, 1f, 0 }, new[] { 1f, 1f, 1f, 0, 1f } }));
-            }
-            using (var font = new Font(FontFamily.GenericSansSerif, 7f))
-                foreach (var t in visible)
+                Bitmap bmp;
+                string error = null;
+                bool wait;
+                lock (sync)
                 {
-                    Bitmap bmp;
-                    string error = null;
-                    bool wait;
-                    lock (sync)
-                    {
-                        tiles.TryGetValue(t.Key, out bmp);
-                        if (failed.TryGetValue(t.Key, out var f) && f.Mode == mode) error = f.Error;
-                        wait = bmp == null && error == null && !pending.Contains(t.Key);
-                    }
-                    if (wait) Request(t.Key);
-                    var r = t.Value;
-                    if (bmp != null)
-                    {
-                        if (inverse == null) g.DrawImage(bmp, r);
-                        else g.DrawImage(bmp, r, 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel, inverse);
-                    }
-                    else if (error != null) g.DrawString(error, font, Brushes.DimGray, new RectangleF(r.X + 4, r.Y + 110, 248, 60));
-                    if (grid)
-                    {
-                        g.DrawRectangle(Pens.DarkGray, r);
-                        g.DrawString(t.Key.Item2 + "/" + t.Key.Item3 + "/" + t.Key.Item4, font, Brushes.DarkRed, r.X + 3, r.Y + r.Height - 14);
-                    }
+                    tiles.TryGetValue(t.Key, out bmp);
+                    if (failed.TryGetValue(t.Key, out var f) && f.Mode == mode) error = f.Error;
+                    wait = bmp == null && error == null && !pending.Contains(t.Key);
                 }
-            inverse?.Dispose();
+                if (wait) Request(t.Key);
+                var r = t.Value;
+                if (bmp != null)
+                {
+                    if (!negative) g.DrawImage(bmp, r);
+                    else g.DrawImage(bmp, r, 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel, Inverse);
+                }
+                else if (error != null) g.DrawString(error, TileFont, Brushes.DimGray, new RectangleF(r.X + 4, r.Y + 110, 248, 60));
+                if (grid)
+                {
+                    g.DrawRectangle(Pens.DarkGray, r);
+                    g.DrawString(t.Key.Item2 + "/" + t.Key.Item3 + "/" + t.Key.Item4, TileFont, Brushes.DarkRed, r.X + 3, r.Y + r.Height - 14);
+                }
+            }
             lock (sync) // keep memory bounded: forget tiles that are not on screen
                 if (tiles.Count > 300)
                 {
@@ -441,12 +441,8 @@ namespace GMap.NET.WindowsForms
             double nice = meters >= 5 * step ? 5 * step : meters >= 2 * step ? 2 * step : step;
             int px = (int)(nice / metersPerPixel), x = 10, y = Height - 12;
             string text = nice >= 1000 ? (nice / 1000).ToString("0.###") + " km" : nice.ToString("0.###") + " m";
-            using (var pen = new Pen(Color.Black, 2))
-            using (var font = new Font(FontFamily.GenericSansSerif, 8f))
-            {
-                g.DrawLines(pen, new[] { new Point(x, y - 6), new Point(x, y), new Point(x + px, y), new Point(x + px, y - 6) });
-                g.DrawString(text, font, Brushes.Black, x + 3, y - 17);
-            }
+            g.DrawLines(ScalePen, new[] { new Point(x, y - 6), new Point(x, y), new Point(x + px, y), new Point(x + px, y - 6) });
+            g.DrawString(text, ScaleFont, Brushes.Black, x + 3, y - 17);
         }
 
         // ---------------- mouse ----------------
@@ -555,8 +551,7 @@ namespace GMap.NET.WindowsForms
             if (selecting)
             {
                 selecting = false;
-                PointLatLng a = FromLocalToLatLng(downAt.X, downAt.Y), b = FromLocalToLatLng(e.X, e.Y);
-                var area = RectLatLng.FromLTRB(Math.Min(a.Lng, b.Lng), Math.Max(a.Lat, b.Lat), Math.Max(a.Lng, b.Lng), Math.Min(a.Lat, b.Lat));
+                Enclosing(new[] { FromLocalToLatLng(downAt.X, downAt.Y), FromLocalToLatLng(e.X, e.Y) }, out var area);
                 if (!area.IsEmpty)
                 {
                     SelectedArea = area;
