@@ -126,14 +126,18 @@ namespace DevExpress.XtraBars
             }
         }
 
-        /// <summary>A drop-down menu filled from links now and each time it opens.</summary>
-        internal static ToolStripDropDownMenu Menu(Func<IEnumerable<BarItemLink>> links)
+        /// <summary>A drop-down menu cleared and filled now and each time it opens.</summary>
+        internal static ToolStripDropDownMenu Menu(Action<ToolStripItemCollection> fill)
         {
             var m = new ContextMenuStrip();
-            Fill(m.Items, links());
-            m.Opening += (s, e) => Fill(m.Items, links());
+            void Refill() { Clear(m.Items); fill(m.Items); }
+            Refill();
+            m.Opening += (s, e) => Refill();
             return m;
         }
+
+        /// <summary>A drop-down menu filled from links now and each time it opens.</summary>
+        internal static ToolStripDropDownMenu Menu(Func<IEnumerable<BarItemLink>> links) => Menu(items => Fill(items, links()));
 
         internal static Bitmap Swatch(Color c)
         {
@@ -200,7 +204,7 @@ namespace DevExpress.XtraBars
             v.Image = large ? largeGlyph ?? glyph : glyph ?? largeGlyph;
             v.DisplayStyle = v.Image == null ? ToolStripItemDisplayStyle.Text : ToolStripItemDisplayStyle.ImageAndText;
             v.TextImageRelation = large ? TextImageRelation.ImageAboveText : TextImageRelation.ImageBeforeText;
-            if (v is ToolStripMenuItem m && ItemShortcut != null) m.ShortcutKeyDisplayString = ShortcutKeyDisplayString ?? ItemShortcut.ToString();
+            if (v is ToolStripMenuItem m && ItemShortcut != null) m.ShortcutKeyDisplayString = ShortcutText;
             RefreshState(v);
         }
 
@@ -208,9 +212,11 @@ namespace DevExpress.XtraBars
         {
             v.Enabled = enabled;
             v.Available = visibility != BarItemVisibility.Never;
-            string keys = ShortcutKeyDisplayString ?? ItemShortcut?.ToString();
+            string keys = ShortcutText;
             v.ToolTipText = keys == null ? caption : caption + " (" + keys + ")";
         }
+
+        string ShortcutText => ShortcutKeyDisplayString ?? ItemShortcut?.ToString();
 
         /// <summary>Splits a long caption of a large button over two lines.</summary>
         static string Wrap(string s)
@@ -386,21 +392,16 @@ namespace DevExpress.XtraBars
 
         internal override ToolStripItem MakeView(BarItemLink link, Place place)
         {
-            var menu = new ContextMenuStrip();
-            void Fill()
+            return Menus.DropDownItem(place, Menus.Menu(items =>
             {
-                Menus.Clear(menu.Items);
                 for (int i = 0; i < Strings.Count; i++)
                 {
                     int k = i;
                     var mi = new ToolStripMenuItem(Strings[i]) { Checked = ShowChecks && i == ItemIndex };
                     mi.Click += (s, e) => { ItemIndex = k; ListItemClick?.Invoke(this, new ListItemClickEventArgs(k)); };
-                    menu.Items.Add(mi);
+                    items.Add(mi);
                 }
-            }
-            Fill();
-            menu.Opening += (s, e) => Fill();
-            return Menus.DropDownItem(place, menu);
+            }));
         }
     }
 
@@ -418,10 +419,8 @@ namespace DevExpress.XtraBars
     {
         internal override ToolStripItem MakeView(BarItemLink link, Place place)
         {
-            var menu = new ContextMenuStrip();
-            void Fill()
+            return Menus.DropDownItem(place, Menus.Menu(items =>
             {
-                Menus.Clear(menu.Items);
                 var form = Ribbon?.FindForm();
                 if (form == null) return;
                 foreach (var panel in Docking.DockManager.PanelsOf(form))
@@ -429,21 +428,18 @@ namespace DevExpress.XtraBars
                     var p = panel;
                     var mi = new ToolStripMenuItem(p.Text) { Checked = p.Visibility == Docking.DockVisibility.Visible };
                     mi.Click += (s, e) => { if (p.Visibility == Docking.DockVisibility.Visible) p.Hide(); else p.Show(); };
-                    menu.Items.Add(mi);
+                    items.Add(mi);
                 }
-                if (menu.Items.Count > 0 && form.MdiChildren.Length > 0) menu.Items.Add(new ToolStripSeparator());
+                if (items.Count > 0 && form.MdiChildren.Length > 0) items.Add(new ToolStripSeparator());
                 foreach (var child in form.MdiChildren)
                 {
                     var c = child;
                     var mi = new ToolStripMenuItem(c.Text) { Checked = c == form.ActiveMdiChild };
                     mi.Click += (s, e) => c.Activate();
-                    menu.Items.Add(mi);
+                    items.Add(mi);
                 }
-                if (menu.Items.Count == 0) menu.Items.Add(new ToolStripMenuItem("(none)") { Enabled = false });
-            }
-            Fill();
-            menu.Opening += (s, e) => Fill();
-            return Menus.DropDownItem(place, menu);
+                if (items.Count == 0) items.Add(new ToolStripMenuItem("(none)") { Enabled = false });
+            }));
         }
     }
 
@@ -863,6 +859,7 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         internal Action<GalleryItem> ItemClicked;
         public XtraEditors.Controls.ItemList<GalleryItemGroup> Groups { get; } = new XtraEditors.Controls.ItemList<GalleryItemGroup>();
         public Size ImageSize { get; set; } = new Size(32, 32);
+        internal Size ItemImageSize => ImageSize.IsEmpty ? new Size(32, 32) : ImageSize;
         public bool ShowItemText { get; set; }
         public bool ShowGroupCaption { get; set; } = true;
         public CheckDrawMode CheckDrawMode { get; set; }
@@ -924,7 +921,7 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         internal void Measure()
         {
             cells.Clear(); captions.Clear();
-            var img = gallery.ImageSize.IsEmpty ? new Size(32, 32) : gallery.ImageSize;
+            var img = gallery.ItemImageSize;
             var items = gallery.Groups.SelectMany(g => g.Items).ToList();
             int textW = 0, textH = 0;
             if (gallery.ShowItemText)
@@ -967,7 +964,7 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         {
             var g = e.Graphics;
             g.TranslateTransform(AutoScrollPosition.X, AutoScrollPosition.Y);
-            var img = gallery.ImageSize.IsEmpty ? new Size(32, 32) : gallery.ImageSize;
+            var img = gallery.ItemImageSize;
             using (var bold = new Font(Font, FontStyle.Bold))
                 foreach (var c in captions)
                 {

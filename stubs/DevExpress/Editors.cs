@@ -458,7 +458,6 @@ namespace DevExpress.XtraEditors.DXErrorProvider
     public class DXErrorProvider : ErrorProvider, ISupportInitialize
     {
         readonly HashSet<Control> errors = new HashSet<Control>();
-        readonly Dictionary<Control, ErrorType> types = new Dictionary<Control, ErrorType>();
         public DXErrorProvider(IContainer container) : base(container) { }
 
         public new void SetError(Control control, string text)
@@ -466,7 +465,8 @@ namespace DevExpress.XtraEditors.DXErrorProvider
             if (string.IsNullOrEmpty(text)) errors.Remove(control); else errors.Add(control);
             base.SetError(control, text);
         }
-        public void SetErrorType(Control control, ErrorType errorType) { types[control] = errorType; }
+        /// <summary>The standard ErrorProvider shows one icon for every kind of error.</summary>
+        public void SetErrorType(Control control, ErrorType errorType) { }
 
         public void ClearErrors()
         {

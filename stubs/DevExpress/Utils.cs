@@ -71,6 +71,7 @@ namespace DevExpress.Utils
         public bool Rounded { get; set; }
         public bool ShowBeak { get; set; }
         public ToolTipType ToolTipType { get; set; }
+        static readonly Image InformationIcon = SystemIcons.Information.ToBitmap(), WarningIcon = SystemIcons.Warning.ToBitmap(), ErrorIcon = SystemIcons.Error.ToBitmap();
         public ToolTipControllerShowEventArgs CreateShowArgs() => new ToolTipControllerShowEventArgs();
 
         public void ShowHint(ToolTipControllerShowEventArgs args, Point screenPoint)
@@ -78,8 +79,8 @@ namespace DevExpress.Utils
             if (window == null || window.IsDisposed) window = new HintWindow();
             Image img = args.ToolTipImage;
             if (img == null && args.IconType != ToolTipIconType.None)
-                img = (args.IconType == ToolTipIconType.Information ? SystemIcons.Information
-                    : args.IconType == ToolTipIconType.Warning ? SystemIcons.Warning : SystemIcons.Error).ToBitmap();
+                img = args.IconType == ToolTipIconType.Information ? InformationIcon
+                    : args.IconType == ToolTipIconType.Warning ? WarningIcon : ErrorIcon;
             window.SetContent(args.Title, args.ToolTip, img, Rounded);
             var area = Screen.FromPoint(screenPoint).WorkingArea;
             int x = Math.Min(screenPoint.X + 12, area.Right - window.Width), y = screenPoint.Y + 16;
