@@ -267,15 +267,6 @@ Public Class MainWindowTests
         End Using
     End Sub
 
-    Private Shared Sub WaitFor(condition As Func(Of Boolean))
-        Dim until As Date = Date.Now.AddSeconds(10)
-        Do Until condition() OrElse Date.Now > until
-            Application.DoEvents()
-            Thread.Sleep(50)
-        Loop
-        Assert.True(condition())
-    End Sub
-
     ' ---- 9. Foursquare in a map tab ----
 
     <Fact>
@@ -326,8 +317,8 @@ Public Class MainWindowTests
             gmap.Zoom = 17
             gmap.Position = ChampDeMars
             Run(map, "GMap1_OnRouteClick", route, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
-            Dim p As GPoint = gmap.FromLatLngToLocal(ChampDeMars)
-            Run(map, "GMap1_MouseClick", gmap, New MouseEventArgs(MouseButtons.Right, 1, CInt(p.X), CInt(p.Y), 0))
+            Dim p As Drawing.Point = Local(gmap, ChampDeMars)
+            Run(map, "GMap1_MouseClick", gmap, New MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0))
             Dim gallery As GalleryDropDown = CType([Get](map, "galFSquare"), GalleryDropDown)
             Dim food As GalleryItem = gallery.Gallery.Groups.SelectMany(Function(g) g.Items).First(Function(i) CStr(i.Tag) = "c2")
             Run(map, "galPOI_GalleryItemClick", gallery.Gallery, New GalleryItemClickEventArgs(food, gallery.Gallery))

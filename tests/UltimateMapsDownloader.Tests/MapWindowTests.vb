@@ -57,14 +57,8 @@ Public Class MapWindowTests
     End Sub
 
     Private Function Local(p As PointLatLng) As Point
-        Dim l As GPoint = Map.FromLatLngToLocal(p)
-        Return New Point(CInt(l.X), CInt(l.Y))
+        Return FormDriver.Local(Map, p)
     End Function
-
-    Private Shared Sub Near(expected As PointLatLng, actual As PointLatLng, Optional tolerance As Double = 0.0001)
-        Assert.InRange(actual.Lat, expected.Lat - tolerance, expected.Lat + tolerance)
-        Assert.InRange(actual.Lng, expected.Lng - tolerance, expected.Lng + tolerance)
-    End Sub
 
     ''' <summary>Runs the message loop until the map's tile loading is over (the animation stops).</summary>
     Private Shared Sub PumpUntilTilesLoaded()
@@ -83,12 +77,7 @@ Public Class MapWindowTests
 
     ''' <summary>Waits for the tiles themselves: the animation may also belong to a load of another map.</summary>
     Private Sub PumpUntilCovered()
-        Dim watch As Stopwatch = Stopwatch.StartNew()
-        While Uncovered() >= 0.05 AndAlso watch.ElapsedMilliseconds < 20000
-            Application.DoEvents()
-            Thread.Sleep(50)
-        End While
-        Assert.True(Uncovered() < 0.05)
+        WaitFor(Function() Uncovered() < 0.05, 20)
     End Sub
 
     ''' <summary>The share of the map image that shows the control's background (no tile there).</summary>

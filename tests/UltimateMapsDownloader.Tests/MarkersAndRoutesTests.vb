@@ -54,17 +54,11 @@ Public Class MarkersAndRoutesTests
     End Sub
 
     Private Function Local(p As PointLatLng) As Point
-        Dim l As GPoint = Map.FromLatLngToLocal(p)
-        Return New Point(CInt(l.X), CInt(l.Y))
+        Return FormDriver.Local(Map, p)
     End Function
 
     Private Sub RightClickMarker(m As GMapMarker)
         Run(m_Form, "GMap1_OnMarkerClick", m, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
-    End Sub
-
-    Private Shared Sub Near(expected As PointLatLng, actual As PointLatLng)
-        Assert.InRange(actual.Lat, expected.Lat - 0.0001, expected.Lat + 0.0001)
-        Assert.InRange(actual.Lng, expected.Lng - 0.0001, expected.Lng + 0.0001)
     End Sub
 
     Private Function UmdMarkers() As List(Of UmdMarker)
